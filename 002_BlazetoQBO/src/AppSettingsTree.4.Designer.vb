@@ -1,0 +1,51 @@
+Partial Class AppSettingsTree
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents cmbTotalSalesOffestItem As System.Windows.Forms.ComboBox
+    Friend WithEvents lblTotalSalesOffsetItem As System.Windows.Forms.Label
+    Friend WithEvents cmbSubtotalItem As System.Windows.Forms.ComboBox
+    Friend WithEvents lblSubtotalItem As System.Windows.Forms.Label
+    Friend WithEvents cmbSalesRecCustomer As System.Windows.Forms.ComboBox
+    Friend WithEvents lblSalesRecCustomer As System.Windows.Forms.Label
+    Friend WithEvents dtReceiptLastProcessed As System.Windows.Forms.DateTimePicker
+    Friend WithEvents lblReceiptLastProcessed As System.Windows.Forms.Label
+    Friend WithEvents lbAdultMedical As System.Windows.Forms.Label
+    Friend WithEvents cbBreakoutAdultMedical As System.Windows.Forms.CheckBox
+    Friend WithEvents cmbGroupAdultMedicalBy As System.Windows.Forms.ComboBox
+    Friend WithEvents cmbGroupMedicalThirdParty As System.Windows.Forms.ComboBox
+    Friend WithEvents lblGroupMed3rdParty As System.Windows.Forms.Label
+    Friend WithEvents lblMedicalGroupBy As System.Windows.Forms.Label
+    Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
+    Friend WithEvents cbTrxLogging As System.Windows.Forms.CheckBox
+    Friend WithEvents lnkMapProducts As System.Windows.Forms.LinkLabel
+    Friend WithEvents lbEntity As System.Windows.Forms.ListBox
+    Friend WithEvents lblQBFileID As System.Windows.Forms.Label
+    Friend WithEvents txtQBFileID As System.Windows.Forms.TextBox
+    Friend WithEvents lblQBDepartment As System.Windows.Forms.Label
+    Friend WithEvents cmbQBDepartment As System.Windows.Forms.ComboBox
+    Friend WithEvents cmbRoundUpItem As System.Windows.Forms.ComboBox
+    Friend WithEvents lblRoundUpItem As System.Windows.Forms.Label
+    Friend WithEvents cbRoundUp As System.Windows.Forms.CheckBox
+    Friend WithEvents lblRoundUp As System.Windows.Forms.Label
+    Friend WithEvents txtThirdPartyUseSuffix As System.Windows.Forms.TextBox
+    Friend WithEvents txtMedUseSuffix As System.Windows.Forms.TextBox
+    Friend WithEvents lblthirdPartyUseSuffix As System.Windows.Forms.Label
+    Friend WithEvents lblMedUseSuffix As System.Windows.Forms.Label
+    Friend WithEvents lblAdultUseSuffix As System.Windows.Forms.Label
+    Friend WithEvents txtAdultUseSuffix As System.Windows.Forms.TextBox
+    Friend WithEvents lblExciseinSaleAmt As System.Windows.Forms.Label
+    Friend WithEvents cbExciseinSaleAmt As System.Windows.Forms.CheckBox
+    Friend WithEvents cmbBillFeesAccount As System.Windows.Forms.ComboBox
+    Friend WithEvents lblFees As System.Windows.Forms.Label
+    Friend WithEvents lblSeparateTax As System.Windows.Forms.Label
+    Friend WithEvents cbSeparateTax As System.Windows.Forms.CheckBox
+    Friend WithEvents cmbAdjItem As System.Windows.Forms.ComboBox
+    Friend WithEvents lblAdjItem As System.Windows.Forms.Label
+    Friend WithEvents LnkMapInvAssetAccts As System.Windows.Forms.LinkLabel
+    Friend WithEvents cmbTipsItem As System.Windows.Forms.ComboBox
+    Friend WithEvents lblTips As System.Windows.Forms.Label
+    Friend WithEvents cmbDeliveryDiscountItem As System.Windows.Forms.ComboBox
+    Friend WithEvents lblDeliveryDiscount As System.Windows.Forms.Label
+    Friend WithEvents cbAlwaysUsePONo As System.Windows.Forms.CheckBox
+    Friend WithEvents cmbBillDate As System.Windows.Forms.ComboBox
+End Class

@@ -1,0 +1,25 @@
+Partial Public Class Main
+    Inherits System.Windows.Forms.Form
+
+    Private Sub AutoProcess()
+        Dim LogDate As String = ""
+        If AppMethodHelper.appSettings.BlazeEntitySettings.Count > 0 Then
+            ' The Try wraps the whole loop, so an exception in one entity skips every entity after
+            ' it.
+            Try
+                For Each entity As AppClassHelper.BlazeEntity In AppMethodHelper.appSettings.BlazeEntitySettings
+                    CommonMethod.LogEntry(AppMethodHelper.logFile, "Begin Processing Entity " & entity.EntityName, False)
+                    ProcessReceipts(entity)
+                    ProcessBills(entity)
+                    CommonMethod.LogEntry(AppMethodHelper.logFile, "End Processing Entity " & entity.EntityName, False)
+                Next
+            Catch ex As Exception
+                CommonMethod.LogEntry(AppMethodHelper.logFile, "Error Processing Endities " & ex.ToString, True)
+            End Try
+        Else
+            CommonMethod.LogEntry(AppMethodHelper.logFile, "No Enties setup ", False)
+        End If
+        ' Logged on every path, even after an error or when no entities are configured.
+        CommonMethod.LogEntry(AppMethodHelper.logFile, "Processing Completed ", False)
+    End Sub
+End Class
