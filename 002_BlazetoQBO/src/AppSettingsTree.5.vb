@@ -9,8 +9,6 @@ Imports Intuit.Ipp.Data
 Partial Public Class AppSettingsTree
 	Inherits System.Windows.Forms.Form
 
-	Private qboClassList As List(Of [Class])
-
     Private Sub ResetEntity()
 
 		' Closes the connection to the entity currently open

@@ -332,7 +332,7 @@ Partial Public Class AppSettingsTree
             }
 
             'Update the refreshtoken and authticket if there was a matching authticket for the reamid
-            Dim qboInfoList = From akey In AppMethodHelper.appSettings.QBFileInfoList Where akey.QBORealmID = authTicketInfo.realmId
+            Dim qboInfoList = From akey In AppMethodHelper.appSettings.QBFileInfoList Where akey.QBPathOrRealm = authTicketInfo.realmId
             ' Tokens are copied only when exactly one stored entry matches. With zero or several
             ' matches, authTicketInfo carries only the realm.
             If qboInfoList.Count = 1 Then

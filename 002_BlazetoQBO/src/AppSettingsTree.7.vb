@@ -266,7 +266,7 @@ Partial Public Class AppSettingsTree
 
         ' This compares the loaded file with the edited one, ignoring ValidTransferAccounts. Any
         ' other difference counts as a pending change.
-        If Not (CompareObjects(Of QBFileInfo)(initialQBFileInfo, currentQBFileInfo, ignorelist)) Then
+        If Not (CompareObjects(initialQBFileInfo, currentQBFileInfo, ignorelist)) Then
 
             Dim result = MessageBox.Show("Cancel current changes?", "Pending Changes", MessageBoxButtons.YesNo)
             Select Case result

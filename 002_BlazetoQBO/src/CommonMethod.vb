@@ -644,10 +644,9 @@ Public Module CommonMethod
         If Not File.Exists(logFilename) Then
             newLogFile = True
         End If
-        ' Same "DOMAIN\login" rule as GetUserName: a name without a backslash throws
-        ' IndexOutOfRangeException.
+        ' The login is the part after "DOMAIN\", or the whole name when it has no domain part.
         Dim UserString() As String = Split(My.User.Name, "\")
-        Dim UserLogin As String = UserString(1)
+        Dim UserLogin As String = UserString(UserString.Length - 1)
         If errorLog Then
             ' Line layout is "| login |  Error      |message". "Error" and "Processing" are padded
             ' to the same 11 characters so the columns line up.

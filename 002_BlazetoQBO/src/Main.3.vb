@@ -988,7 +988,7 @@ Partial Public Class Main
                                                             ' IncludeItem False keeps the invoice from being
                                                             ' added for the whole day. When a user answers Yes,
                                                             ' the run aborts after this transaction.
-                                                            Dim payXrefFinder As AppClassHelper.PaymentXref = entity.PaymentItemXref.Find(Function(x) x.BlazeItem = payment.paymentOption)
+                                                            Dim payXrefFinder As AppClassHelper.PaymentXref = entity.PaymentItemXref.Find(Function(x) x.BlazeValue = payment.paymentOption)
                                                             If payXrefFinder Is Nothing Then
                                                                 IncludeItem = False
                                                                 LogEntry(logFile, "Payment Method: " & payment.paymentOption & " Not setup.  " &
@@ -1012,7 +1012,7 @@ Partial Public Class Main
                                                             ' "2" at or after it. A cutoff string that
                                                             ' Date.Parse cannot read throws to the per-day
                                                             ' handler, and the rest of the day is skipped.
-                                                            Dim cutoffTime As String = entity.PaymentItemXref.Find(Function(x) x.BlazeItem = payment.paymentOption).CutoffTime
+                                                            Dim cutoffTime As String = entity.PaymentItemXref.Find(Function(x) x.BlazeValue = payment.paymentOption).CutoffTime
 
                                                             If cutoffTime = "" Then
                                                                 rowHour = "0"
@@ -1654,7 +1654,7 @@ Partial Public Class Main
                                         ' one active inventory asset account. Otherwise the
                                         ' invoice is not added. A failed lookup query leaves the
                                         ' flags unchanged.
-                                        Dim inventoryXref As AppClassHelper.InvAssetProductXref = entity.InvAssetProductXref.Find(Function(x) x.BlazeItem = item.OriginalProductCategory)
+                                        Dim inventoryXref As AppClassHelper.InvAssetProductXref = entity.InvAssetProductXref.Find(Function(x) x.BlazeValue = item.OriginalProductCategory)
                                         If inventoryXref IsNot Nothing Then
                                             qbInventoryCOA = inventoryXref.QbInventoryAssetListID
 
@@ -1691,7 +1691,7 @@ Partial Public Class Main
                                         ' full name gives the item used on the line. Anything
                                         ' other than exactly one match by full name, or an error,
                                         ' stops the invoice.
-                                        Dim itemXref As AppClassHelper.ProductXref = entity.ProductXref.Find(Function(x) x.BlazeItem = item.ProductCategory)
+                                        Dim itemXref As AppClassHelper.ProductXref = entity.ProductXref.Find(Function(x) x.BlazeValue = item.ProductCategory)
                                         If itemXref IsNot Nothing Then
                                             qbItemName = itemXref.QBItemListID
                                             qbItemList = New List(Of Intuit.Ipp.Data.Item)
@@ -2070,7 +2070,7 @@ Partial Public Class Main
                                                 For Each blazeTax As BlazeAPI.ReceiptTaxData In blazeTaxList
 
                                                     Dim blazeInclude As AppClassHelper.BlazeXref
-                                                    blazeInclude = entity.TaxItemXref.Find(Function(x) x.BlazeItem = blazeTax.TaxType)
+                                                    blazeInclude = entity.TaxItemXref.Find(Function(x) x.BlazeValue = blazeTax.TaxType)
 
                                                     ' A tax type must be mapped, marked Include and come
                                                     ' to a non-zero cents value to be posted. The Else
@@ -2188,7 +2188,7 @@ Partial Public Class Main
                                                 ' still balances. These lines are not added to
                                                 ' receiptTotal or cogsTotal.
                                                 Dim blazeInclude As AppClassHelper.PaymentXref
-                                                blazeInclude = entity.PaymentItemXref.Find(Function(x) x.BlazeItem = payment.PaymentOption)
+                                                blazeInclude = entity.PaymentItemXref.Find(Function(x) x.BlazeValue = payment.PaymentOption)
 
                                                 If blazeInclude Is Nothing Then
                                                     msg = "Blaze Payment Type '" & payment.PaymentOption & "' is not mapped. Update Settings and reprocess Invoices/Payments"
@@ -2331,7 +2331,7 @@ Partial Public Class Main
 
                                                         For Each payment As BlazeAPI.ReceiptPaymentData In blazePaymentsList
 
-                                                            Dim foundPaymentMethod As AppClassHelper.PaymentXref = entity.PaymentItemXref.Find(Function(x) x.BlazeItem = payment.PaymentOption)
+                                                            Dim foundPaymentMethod As AppClassHelper.PaymentXref = entity.PaymentItemXref.Find(Function(x) x.BlazeValue = payment.PaymentOption)
 
                                                             If foundPaymentMethod Is Nothing Then
                                                                 IncludeItem = False
@@ -2393,7 +2393,7 @@ Partial Public Class Main
 
 
                                                                 If addCreditMemo Then
-                                                                    AddCreditMemo(_qBOnlineHelper, _authTicketInfo, entity, invoice,
+                                                                    Me.AddCreditMemo(_qBOnlineHelper, _authTicketInfo, entity, invoice,
                                                                           payment.PaymentOption, paymentAmount, classTrackingPerTxn,
                                                                           departmentTrackingEnabled, receiptProcessDate)
                                                                 End If
@@ -2417,8 +2417,8 @@ Partial Public Class Main
                                                         qbJournalListName = New List(Of AppClassHelper.InvoiceItemTypeSummary)
                                                         For Each lineJournalItem As BlazeAPI.ReceiptCOGSData In blazeCOGSList
 
-                                                            Dim cogsJournalFrom = entity.ProductXref.Where(Function(x) x.BlazeItem = lineJournalItem.ProductCategory)
-                                                            Dim cogsInventoryFrom = entity.InvAssetProductXref.Where(Function(x) x.BlazeItem = lineJournalItem.OriginalProductCategory)
+                                                            Dim cogsJournalFrom = entity.ProductXref.Where(Function(x) x.BlazeValue = lineJournalItem.ProductCategory)
+                                                            Dim cogsInventoryFrom = entity.InvAssetProductXref.Where(Function(x) x.BlazeValue = lineJournalItem.OriginalProductCategory)
 
                                                             ' Only categories with exactly one item mapping and
                                                             ' one inventory asset mapping reach the journal. Any

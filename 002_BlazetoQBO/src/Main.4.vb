@@ -79,7 +79,7 @@ Partial Public Class Main
         ' msg is a form-level field shared by all the Add helpers, so each one resets it on entry.
         msg = ""
         Try
-            Dim xref As AppClassHelper.BlazeXref = taxItemXref.Find(Function(x) x.BlazeGUID = BlazeTaxType)
+            Dim xref As AppClassHelper.BlazeXref = taxItemXref.Find(Function(x) x.BlazeValue = BlazeTaxType)
             If xref Is Nothing Then
                 msg = "Blaze Tax '" & BlazeTaxType & "' is not mapped. Update Settings and reprocess Sales Receipts"
                 msg &= " See Log for details. Sales Receipt not added for " & txnDate.ToShortDateString & "."
@@ -157,7 +157,7 @@ Partial Public Class Main
         ' and zero is skipped by both.
         If netPayTypeAmount > 0 Then
             Try
-                Dim xref As AppClassHelper.PaymentXref = entity.PaymentItemXref.Find(Function(x) x.PaymentGUID = BlazePaymentType)
+                Dim xref As AppClassHelper.PaymentXref = entity.PaymentItemXref.Find(Function(x) x.BlazeValue = BlazePaymentType)
                 If xref Is Nothing Then
                     msg = "Blaze Payment Type '" & BlazePaymentType & "' is not mapped. Manually add a payment for " & netPayTypeAmount.ToString("C2")
                     summaryList.Add(entity.EntityName, entity.ShopKey, "Invoice/Payments", processingDate, msg)
@@ -200,7 +200,7 @@ Partial Public Class Main
         ' Only negative net amounts get a credit memo. Zero and positive return "".
         If netPayTypeAmount < 0 Then
             Try
-                Dim xref As AppClassHelper.PaymentXref = entity.PaymentItemXref.Find(Function(x) x.PaymentGUID = BlazePaymentType)
+                Dim xref As AppClassHelper.PaymentXref = entity.PaymentItemXref.Find(Function(x) x.BlazeValue = BlazePaymentType)
                 If xref Is Nothing Then
                     msg = "Blaze Payment Type '" & BlazePaymentType & "' is not mapped. Update Settings and reprocess Invoices/Payments"
                     summaryList.Add(entity.EntityName, entity.ShopKey, "Invoice/Payments", processingDate, msg)
