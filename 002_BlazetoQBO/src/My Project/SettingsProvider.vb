@@ -46,7 +46,7 @@ Namespace My
             Directory.CreateDirectory(Path.GetDirectoryName(FileName))
             Dim stored As New XElement("settings")
             For Each value As SettingsPropertyValue In collection
-                stored.Add(New XElement(value.Name, value.SerializedValue))
+                stored.Add(New XElement(value.Name, value.PropertyValue))
             Next
             stored.Save(FileName)
         End Sub

@@ -1,0 +1,34 @@
+Imports System.IO
+
+''' <summary>Sets the program up the way a start behind the licence check leaves it.</summary>
+Friend Module Program
+
+    Friend ReadOnly Property Settings As Blaze_to_QBO.My.MySettings
+        Get
+            Return Blaze_to_QBO.My.MySettings.Default
+        End Get
+    End Property
+
+    ''' <summary>A new shared data folder, which also holds the user settings.</summary>
+    Friend Function NewDataFolder() As String
+        Dim folder = Path.Combine(Path.GetTempPath, "BlazetoQBO.Tests", Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(folder)
+        Environment.SetEnvironmentVariable("XDG_DATA_HOME", folder)
+        Settings.CommonDataFolder = folder
+        AppMethodHelper.EstablishFoldersAndFiles()
+        Return folder
+    End Function
+
+    Friend Function ReadLog() As String
+        Return If(File.Exists(AppMethodHelper.logFile), File.ReadAllText(AppMethodHelper.logFile), "")
+    End Function
+
+    Friend Sub SetField(target As Object, name As String, value As Object)
+        target.GetType.GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(target, value)
+    End Sub
+
+    ''' <summary>Raises a control's Click as a user's click would, also while its form is not shown.</summary>
+    Friend Sub Click(control As Control)
+        control.GetType.GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(control, {EventArgs.Empty})
+    End Sub
+End Module
