@@ -3,7 +3,7 @@ Imports System.Net
 Imports Newtonsoft.Json
 
 Partial Public Class BlazeAPI
-    Private Const _baseURL As String = "https://api.partners.blaze.me/api/v1/partner/"
+    Private Shared ReadOnly _baseURL As String = If(Environment.GetEnvironmentVariable("BLAZE_API_URL"), "https://api.partners.blaze.me/api/v1/partner/")
     Private Const _tableURL As String = "torlanixAPIStack/TORLANIXData/v1/"
     Shared _getProductEndpoint As String = "products"
     Shared _getTransactionEndpoint As String = "transactions"

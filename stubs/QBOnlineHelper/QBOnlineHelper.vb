@@ -138,9 +138,15 @@ Public Class QBOnlineHelper
         Dim stored As Object = entity
         stored.Id = company.NextId.ToString
         company.NextId += 1
+        If TypeOf stored Is Transaction AndAlso stored.Line IsNot Nothing Then
+            For Each line As Line In stored.Line
+                line.Amount = Math.Round(line.Amount, 2)
+            Next
+        End If
         If TypeOf stored Is SalesTransaction Then
-            stored.TotalAmt = stored.Line.Where(Function(l As Line) l.DetailType = LineDetailTypeEnum.SalesItemLineDetail).Sum(Function(l As Line) l.Amount)
-            If String.IsNullOrEmpty(stored.DocNumber) Then stored.DocNumber = stored.Id
+            Dim sale = CType(stored, SalesTransaction)
+            sale.TotalAmt = sale.Line.Where(Function(l) l.DetailType = LineDetailTypeEnum.SalesItemLineDetail).Sum(Function(l) l.Amount)
+            If String.IsNullOrEmpty(sale.DocNumber) Then sale.DocNumber = sale.Id
         End If
         If TypeOf stored Is NameBase AndAlso String.IsNullOrEmpty(stored.FullyQualifiedName) Then stored.FullyQualifiedName = stored.DisplayName
         EntityList(Of T)(company).Add(entity)

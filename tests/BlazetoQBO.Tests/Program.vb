@@ -3,6 +3,8 @@ Imports System.IO
 ''' <summary>Sets the program up the way a start behind the licence check leaves it.</summary>
 Friend Module Program
 
+    Friend Const SampleRealm As String = "9341452846951000"
+
     Friend ReadOnly Property Settings As Blaze_to_QBO.My.MySettings
         Get
             Return Blaze_to_QBO.My.MySettings.Default
@@ -17,6 +19,27 @@ Friend Module Program
         Settings.CommonDataFolder = folder
         AppMethodHelper.EstablishFoldersAndFiles()
         Return folder
+    End Function
+
+    ''' <summary>
+    ''' A fresh copy of the sample QuickBooks Online company, and the application connection that
+    ''' Main_Load makes after the licence check.
+    ''' </summary>
+    Friend Function UseSampleCompany() As String
+        Dim folder = Path.Combine(NewDataFolder(), "QBOCompanies")
+        Directory.CreateDirectory(folder)
+        File.Copy(Path.Combine(Path.GetDirectoryName(GetType(Program).Assembly.Location), "QBOCompanies", SampleRealm & ".json"), Path.Combine(folder, SampleRealm & ".json"))
+        Environment.SetEnvironmentVariable("QBO_COMPANY_FOLDER", folder)
+        AppMethodHelper.qboEnvironment = "Production"
+        AppMethodHelper.qboConnection = APIHelper.CheckinModule.QBOApplicationConnection(76, False, False, "")
+        AppMethodHelper.appSettings = New AppClassHelper.AppSettings(Settings.CommonDataFolder)
+        Return folder
+    End Function
+
+    Friend Function Query(Of T)(text As String) As List(Of T)
+        Dim connection = AppMethodHelper.qboConnection
+        Dim company As New QBOnlineHelper.QBOnlineHelper(connection.ClientID, connection.ClientSecret, connection.RedirectURL, "Production", connection.QueryBaseURL, "", "")
+        Return company.GetList(Of T)(text, New QBOnlineHelper.QBOnlineHelper.AuthTicketInfo With {.realmId = SampleRealm}, "")
     End Function
 
     Friend Function ReadLog() As String
