@@ -1,7 +1,7 @@
 Partial Public Class Main
     Inherits System.Windows.Forms.Form
 
-    Private Sub AutoProcess()
+    Private Async Function AutoProcess() As Task
         Dim LogDate As String = ""
         If AppMethodHelper.appSettings.BlazeEntitySettings.Count > 0 Then
             ' The Try wraps the whole loop, so an exception in one entity skips every entity after
@@ -9,6 +9,7 @@ Partial Public Class Main
             Try
                 For Each entity As AppClassHelper.BlazeEntity In AppMethodHelper.appSettings.BlazeEntitySettings
                     CommonMethod.LogEntry(AppMethodHelper.logFile, "Begin Processing Entity " & entity.EntityName, False)
+                    Await ConnectQBO(entity)
                     ProcessReceipts(entity)
                     ProcessBills(entity)
                     CommonMethod.LogEntry(AppMethodHelper.logFile, "End Processing Entity " & entity.EntityName, False)
@@ -21,5 +22,5 @@ Partial Public Class Main
         End If
         ' Logged on every path, even after an error or when no entities are configured.
         CommonMethod.LogEntry(AppMethodHelper.logFile, "Processing Completed ", False)
-    End Sub
+    End Function
 End Class

@@ -308,7 +308,7 @@ Partial Public Class Main
         Dim line As New Line
 
         'set line type
-        line.DetailType = LineDetailTypeEnum.ItemBasedExpenseLineDetail
+        line.DetailType = LineDetailTypeEnum.PaymentLineDetail
         line.DetailTypeSpecified = True
         'create line detail
         Dim paymentItemLineDetail As New PaymentLineDetail
@@ -401,7 +401,7 @@ Partial Public Class Main
             End If
         End Try
         If vendor IsNot Nothing Then
-            LogEntry(logFile, entity.EntityName & " Vendor '" & vendorName & "' has been added to QuickBooks.", False)
+            msg = entity.EntityName & " Vendor '" & vendorName & "' has been added to QuickBooks."
             summaryList.Add(entity.EntityName, entity.ShopKey, processType, processingDate, msg)
             LogEntry(logFile, msg, False)
         End If

@@ -35,7 +35,7 @@ Partial Public Class Main
     Private errorSpreadsheet As String
     Private manualCreditsProcessed As Boolean
     Private summaryList As SummaryList
-    Private summaryErrorList As SummaryList
+    Private summaryErrorList As New SummaryList
     Private dbErrMessage As String
     Private SelectedLocation As String
     Private entityList As List(Of AppClassHelper.BlazeEntity)
@@ -89,7 +89,7 @@ Partial Public Class Main
     End Sub
 
 
-    Private Sub Main_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Async Sub Main_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Try
             'Because TLS was tightened in 2018.  As of 6/27/2023, only TLS 1.2 is accepted for API calls
             CCRErrorMode.SetError()
@@ -235,7 +235,7 @@ Partial Public Class Main
 
             ' Hidden mode processes without showing the form and then closes it.
             If hideGUI Then
-                AutoProcess()
+                Await AutoProcess()
                 Me.Close()
             End If
 

@@ -221,3 +221,15 @@ End Class
 Public Class JournalEntry
     Inherits Transaction
 End Class
+
+Public Class AccountBasedExpenseLineDetail
+    Public Property AccountRef As ReferenceType
+    Public Property ClassRef As ReferenceType
+End Class
+
+Public Class Bill
+    Inherits Transaction
+    Public Property VendorRef As ReferenceType
+    Public Property APAccountRef As ReferenceType
+    Public Property TotalAmt As Decimal
+End Class

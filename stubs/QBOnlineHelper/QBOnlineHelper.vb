@@ -35,6 +35,7 @@ Public Class QBOnlineHelper
         Public Property Payment As New List(Of Payment)
         Public Property CreditMemo As New List(Of CreditMemo)
         Public Property JournalEntry As New List(Of JournalEntry)
+        Public Property Bill As New List(Of Bill)
     End Class
 
     Private ReadOnly _folder As String
@@ -148,6 +149,7 @@ Public Class QBOnlineHelper
             sale.TotalAmt = sale.Line.Where(Function(l) l.DetailType = LineDetailTypeEnum.SalesItemLineDetail).Sum(Function(l) l.Amount)
             If String.IsNullOrEmpty(sale.DocNumber) Then sale.DocNumber = sale.Id
         End If
+        If TypeOf stored Is Bill Then stored.TotalAmt = CType(stored, Bill).Line.Sum(Function(l) l.Amount)
         If TypeOf stored Is NameBase AndAlso String.IsNullOrEmpty(stored.FullyQualifiedName) Then stored.FullyQualifiedName = stored.DisplayName
         EntityList(Of T)(company).Add(entity)
         Save(ati, company)

@@ -64,8 +64,34 @@ Friend Module SampleShop
         StartBlaze()
         UseSampleCompany()
         SaveSetup(entity)
+        Blaze_to_QBO.My.MyProject.Forms.Main = Nothing
         Dim main = Blaze_to_QBO.My.MyProject.Forms.Main
         main.GetType.GetMethod("ResetForm", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main, Nothing)
         Return main
+    End Function
+
+    ''' <summary>
+    ''' Clicks Receipts or Bills, up to the cutoff date, or for the single date when one is given;
+    ''' returns the messages shown.
+    ''' </summary>
+    Friend Function Run(main As Main, button As Button, Optional cutoff As Date? = Nothing, Optional singleDate As Date? = Nothing,
+                        Optional answer As DialogResult = DialogResult.OK) As String
+        Using boxes As New Dialogs(answer)
+            If cutoff.HasValue Then
+                main.cbCutoffDate.Checked = True
+                main.dtpCutoffDate.Value = cutoff.Value
+            End If
+            If singleDate.HasValue Then
+                main.cbSingleDate.Checked = True
+                main.dtReceipts.Value = singleDate.Value
+                main.dtBills.Value = singleDate.Value
+            End If
+            Click(button)
+            Return boxes.All
+        End Using
+    End Function
+
+    Friend Function SavedEntity() As BlazeEntity
+        Return New AppSettings(Settings.CommonDataFolder).BlazeEntitySettings.Single
     End Function
 End Module
