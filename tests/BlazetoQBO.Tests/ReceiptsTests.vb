@@ -2,34 +2,101 @@ Imports Intuit.Ipp.Data
 
 Public Class ReceiptsTests
 
+    Private Shared Function Invoices() As Dictionary(Of Date, Invoice)
+        Return Query(Of Invoice)("SELECT * FROM Invoice").ToDictionary(Function(i) i.TxnDate)
+    End Function
+
+    Private Shared Function Payments(day As Date) As String
+        Return String.Join(" ", Query(Of Payment)("SELECT * FROM Payment WHERE TxnDate = '" & day.ToString("yyyy-MM-dd") & "'").
+                                Select(Function(p) p.PaymentMethodRef.Value & "=" & p.TotalAmt.ToString("0.00")))
+    End Function
+
     <Fact>
     Public Sub ReceiptsPostsEachDay()
         Dim main = OpenMain(NewEntity())
+        Assert.Equal("Sales Receipt processing Is completed", Run(main, main.btnProcessReceipts, cutoff:=SecondDay))
+
+        Dim posted = Invoices()
+        Assert.Equal(109.84D, posted(FirstDay).TotalAmt)
+        Assert.Equal(127.05D, posted(SecondDay).TotalAmt)
+        Assert.Equal("70", posted(FirstDay).CustomerRef.Value)
+        Assert.Equal("50", posted(FirstDay).ClassRef.Value)
+        ' Day one: cash less change and the cash refund, the card with its tip, the debit delivery.
+        Assert.Equal("80=54.00 81=18.53 82=37.31", Payments(FirstDay))
+        Assert.Equal("80=101.00 81=26.05", Payments(SecondDay))
+        Dim payment = Query(Of Payment)("SELECT * FROM Payment").First
+        Assert.Equal(LineDetailTypeEnum.PaymentLineDetail, payment.Line.Single.DetailType)
+        Assert.Equal(posted(FirstDay).Id, payment.Line.Single.LinkedTxn.Single.TxnId)
+        ' Day two's debit refund leaves a negative debit total, moved by a credit memo.
+        Assert.Equal({SecondDay}, Query(Of CreditMemo)("SELECT * FROM CreditMemo").Select(Function(c) c.TxnDate))
+
+        Dim cogs = Query(Of JournalEntry)("SELECT * FROM JournalEntry WHERE TxnDate = '2026-12-01'").Single
+        Assert.Equal("Sales COGS", cogs.PrivateNote)
+        Assert.Equal("Debit 5=15.00|Credit 3=15.00|Debit 6=18.00|Credit 4=18.00",
+                     String.Join("|", cogs.Line.Select(Function(l) CType(l.AnyIntuitObject, JournalEntryLineDetail).PostingType.ToString & " " &
+                                                                   CType(l.AnyIntuitObject, JournalEntryLineDetail).AccountRef.Value & "=" & l.Amount.ToString("0.00"))))
+        Assert.Equal(SecondDay, SavedEntity.ReceiptLastProcessed)
+    End Sub
+
+    <Fact>
+    Public Sub HiddenRunPostsEveryEntity()
+        Dim main = OpenMain(NewEntity())
+        SetField(main, "hideGUI", True)
+        main.cbCutoffDate.Checked = True
+        main.dtpCutoffDate.Value = FirstDay
         Using boxes As New Dialogs
-            main.cbCutoffDate.Checked = True
-            main.dtpCutoffDate.Value = SecondDay
-            Click(main.btnProcessReceipts)
-            Console.WriteLine(boxes.All)
+            CType(main.GetType.GetMethod("AutoProcess", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main, Nothing), Task).Wait()
+            Assert.Empty(boxes.Texts)
         End Using
-        Console.WriteLine(ReadLog)
-        For Each inv In Query(Of Invoice)("SELECT * FROM Invoice")
-            Console.WriteLine(inv.TxnDate & " " & inv.TotalAmt & " " & inv.DocNumber)
-            For Each l In inv.Line
-                Console.WriteLine("   " & l.Amount & " " & l.DetailType.ToString & " " & If(TypeOf l.AnyIntuitObject Is SalesItemLineDetail, CType(l.AnyIntuitObject, SalesItemLineDetail).ItemRef.Value, "") & " " & l.Description)
-            Next
-        Next
-        For Each p In Query(Of Payment)("SELECT * FROM Payment")
-            Console.WriteLine("pay " & p.TxnDate & " " & p.TotalAmt & " " & p.PaymentMethodRef.Value)
-        Next
-        For Each p In Query(Of CreditMemo)("SELECT * FROM CreditMemo")
-            Console.WriteLine("cm " & p.TxnDate & " " & p.TotalAmt)
-        Next
-        For Each j In Query(Of JournalEntry)("SELECT * FROM JournalEntry")
-            Console.WriteLine("je " & j.TxnDate & " " & j.PrivateNote)
-            For Each l In j.Line
-                Dim d = CType(l.AnyIntuitObject, JournalEntryLineDetail)
-                Console.WriteLine("   " & l.Amount & " " & d.PostingType.ToString & " " & d.AccountRef.Value)
-            Next
-        Next
+        Assert.Equal({FirstDay}, Invoices.Keys)
+        Assert.Equal(2, Query(Of Bill)("SELECT * FROM Bill").Count)
+        Assert.Contains("Begin Processing Entity Santa Rosa", ReadLog)
+        Assert.Contains("Processing Completed", ReadLog)
+    End Sub
+
+    <Fact>
+    Public Sub DayAlreadyPostedIsNotPostedAgainForTheSameCustomer()
+        Dim main = OpenMain(NewEntity())
+        Run(main, main.btnProcessReceipts, singleDate:=FirstDay)
+        Dim shown = Run(main, main.btnProcessReceipts, singleDate:=FirstDay)
+        Assert.Contains("already exists for " & FirstDay.ToShortDateString, shown)
+        Assert.Single(Invoices)
+        ' A single date leaves the saved date as it was.
+        Assert.Equal(FirstDay.AddDays(-1), SavedEntity.ReceiptLastProcessed)
+
+        ' Another customer has no invoice that day, so it is posted for that one.
+        Dim entity = SavedEntity()
+        entity.QBReceiptCustomerItemID = "71"
+        SaveSetup(entity)
+        Run(main, main.btnProcessReceipts, singleDate:=FirstDay)
+        Assert.Equal(2, Query(Of Invoice)("SELECT * FROM Invoice WHERE TxnDate = '2026-12-01'").Count)
+        Assert.Single(Query(Of Invoice)("SELECT * FROM Invoice WHERE CustomerRef = '71'"))
+    End Sub
+
+    <Fact>
+    Public Sub UnmappedPaymentTypeStopsTheInvoice()
+        Dim entity = NewEntity()
+        entity.PaymentItemXref.RemoveAll(Function(x) x.BlazeValue = "Debit Card")
+        Dim main = OpenMain(entity)
+        Dim shown = Run(main, main.btnProcessReceipts, cutoff:=FirstDay, answer:=DialogResult.No)
+        Assert.Contains("Payment Method: Debit Card Not setup.  Invoice Not created for " & FirstDay.ToShortDateString, shown)
+        Assert.Empty(Invoices)
+        Assert.Equal(FirstDay.AddDays(-1), SavedEntity.ReceiptLastProcessed)
+    End Sub
+
+    <Fact>
+    Public Sub TaxTypeNotIncludedStopsTheInvoice()
+        Dim entity = NewEntity()
+        entity.TaxItemXref.Single(Function(x) x.BlazeValue = "State").Include = False
+        Dim main = OpenMain(entity)
+        Assert.Contains("Invoice not created.  Tax Item not setup for: State", Run(main, main.btnProcessReceipts, cutoff:=FirstDay))
+        Assert.Empty(Invoices)
+    End Sub
+
+    <Fact>
+    Public Sub CutoffBeforeTheLastProcessedDatePostsNothing()
+        Dim main = OpenMain(NewEntity())
+        Assert.Contains("Cutoff Date Is before the last processed Date", Run(main, main.btnProcessReceipts, cutoff:=FirstDay.AddDays(-1)))
+        Assert.Empty(Invoices)
     End Sub
 End Class
