@@ -42,7 +42,7 @@ Partial Public Class AppSettingsTree
     ''' Friend scope lets any type in this assembly read or replace the current entity, so its state
     ''' can change outside this form.
     ''' </summary>
-    Friend currentEntity As AppClassHelper.BlazeEntity
+    Friend currentEntity As New AppClassHelper.BlazeEntity
     Private initialEntity As AppClassHelper.BlazeEntity
     Private qboAllAccountList As List(Of Intuit.Ipp.Data.Account)
     ''' <summary>

@@ -12,6 +12,7 @@ Friend Class Dialogs
     Private ReadOnly Answer As DialogResult
     Public ReadOnly Texts As New List(Of String)
     Public OnForm As Action(Of Form)
+    Private ReadOnly Handling As New HashSet(Of Form)
 
     Public Sub New(Optional answer As DialogResult = DialogResult.OK)
         Me.Answer = answer
@@ -26,13 +27,16 @@ Friend Class Dialogs
 
     Private Sub Ticker_Tick(sender As Object, e As EventArgs) Handles Ticker.Tick
         For Each open As Form In Application.OpenForms.Cast(Of Form).ToList
-            If Not open.Modal OrElse Not open.Visible Then Continue For
+            If Not open.Modal OrElse Not open.Visible OrElse Handling.Contains(open) Then Continue For
             Dim textField = open.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
             If textField IsNot Nothing Then
                 Texts.Add(CStr(textField.GetValue(open)))
                 open.DialogResult = Answer
             ElseIf OnForm IsNot Nothing Then
-                OnForm(open)
+                ' Handed on through the message loop, so that the message boxes it opens are
+                ' answered by later ticks.
+                Handling.Add(open)
+                open.BeginInvoke(OnForm, open)
             Else
                 open.Close()
             End If
@@ -41,5 +45,12 @@ Friend Class Dialogs
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Ticker.Dispose()
+        ' The dialogs handed on are closed, not disposed, by the program; they and the others are
+        ' disposed or finalized now, while the display is there.
+        For Each handled In Handling
+            handled.Dispose()
+        Next
+        GC.Collect()
+        GC.WaitForPendingFinalizers()
     End Sub
 End Class

@@ -2,9 +2,8 @@ Public Class MenuTests
 
     <Fact>
     Public Sub AboutShowsTheProgramInfo()
-        Dim main As New Main
         Dim shown As String = ""
-        Using boxes As New Dialogs
+        Using main As New Main, boxes As New Dialogs
             boxes.OnForm = Sub(f)
                                Dim about = DirectCast(f, AboutBox1)
                                shown = String.Join("|", about.LabelProductName.Text, about.LabelVersion.Text, about.LabelCompanyName.Text)
