@@ -169,42 +169,42 @@ Partial Public Class AppSettingsTree
         End If
         ' This combo pattern fails on no selection, or on index 0 when index 0 is a placeholder.
         ' Index 0 passes only as the sole item and not "<Not Selected>". Items {"<Not Selected>",
-        ' "Sales"} at index 0 fails, while {"Sales"} at index 0 passes. The customer combo
-        ' compares FullyQualifiedName, item combos compare Name.
+        ' "Sales"} at index 0 fails, while {"Sales"} at index 0 passes. The placeholder is known
+        ' by its FullyQualifiedName.
         If cmbSalesRecCustomer.SelectedIndex < 0 OrElse (cmbSalesRecCustomer.SelectedIndex = 0 And (cmbSalesRecCustomer.Items.Count > 1 Or cmbSalesRecCustomer.SelectedItem.FullyQualifiedName = "<Not Selected>")) Then
             errorMsg = UpdateErrorMessage(errorMsg, "QBO Invoice Customer selection is required.")
         End If
         ' A discount item is required only when discounts are not shown separately.
         If Not cbShowDiscount.Checked Then
-            If cmbDiscountItem.SelectedIndex < 0 OrElse (cmbDiscountItem.SelectedIndex = 0 And (cmbDiscountItem.Items.Count > 1 Or cmbDiscountItem.SelectedItem.Name = "<Not Selected>")) Then
+            If cmbDiscountItem.SelectedIndex < 0 OrElse (cmbDiscountItem.SelectedIndex = 0 And (cmbDiscountItem.Items.Count > 1 Or cmbDiscountItem.SelectedItem.FullyQualifiedName = "<Not Selected>")) Then
                 errorMsg = UpdateErrorMessage(errorMsg, "QBO Discount Item selection is required.")
             End If
         End If
-        If cmbCardFeesItem.SelectedIndex < 0 OrElse (cmbCardFeesItem.SelectedIndex = 0 And (cmbCardFeesItem.Items.Count > 1 Or cmbCardFeesItem.SelectedItem.Name = "<Not Selected>")) Then
+        If cmbCardFeesItem.SelectedIndex < 0 OrElse (cmbCardFeesItem.SelectedIndex = 0 And (cmbCardFeesItem.Items.Count > 1 Or cmbCardFeesItem.SelectedItem.FullyQualifiedName = "<Not Selected>")) Then
             errorMsg = UpdateErrorMessage(errorMsg, "QBO Card Fees Item selection is required.")
         End If
-        If cmbDeliveryFeesItem.SelectedIndex < 0 OrElse (cmbDeliveryFeesItem.SelectedIndex = 0 And (cmbDeliveryFeesItem.Items.Count > 1 Or cmbDeliveryFeesItem.SelectedItem.Name = "<Not Selected>")) Then
+        If cmbDeliveryFeesItem.SelectedIndex < 0 OrElse (cmbDeliveryFeesItem.SelectedIndex = 0 And (cmbDeliveryFeesItem.Items.Count > 1 Or cmbDeliveryFeesItem.SelectedItem.FullyQualifiedName = "<Not Selected>")) Then
             errorMsg = UpdateErrorMessage(errorMsg, "QBO Delivery Fees Item selection is required.")
         End If
-        If cmbTotalSalesOffestItem.SelectedIndex < 0 OrElse (cmbTotalSalesOffestItem.SelectedIndex = 0 And (cmbTotalSalesOffestItem.Items.Count > 1 Or cmbTotalSalesOffestItem.SelectedItem.Name = "<Not Selected>")) Then
+        If cmbTotalSalesOffestItem.SelectedIndex < 0 OrElse (cmbTotalSalesOffestItem.SelectedIndex = 0 And (cmbTotalSalesOffestItem.Items.Count > 1 Or cmbTotalSalesOffestItem.SelectedItem.FullyQualifiedName = "<Not Selected>")) Then
             errorMsg = UpdateErrorMessage(errorMsg, "QBO Sales Tax Offset Item selection is required.")
         End If
-        If cbShowReturn.Checked AndAlso (cmbReturnItem.SelectedIndex < 0 OrElse (cmbReturnItem.SelectedIndex = 0 AndAlso (cmbReturnItem.Items.Count > 1 OrElse cmbReturnItem.SelectedItem.Name = "<Not Selected>"))) Then
+        If cbShowReturn.Checked AndAlso (cmbReturnItem.SelectedIndex < 0 OrElse (cmbReturnItem.SelectedIndex = 0 AndAlso (cmbReturnItem.Items.Count > 1 OrElse cmbReturnItem.SelectedItem.FullyQualifiedName = "<Not Selected>"))) Then
             errorMsg = UpdateErrorMessage(errorMsg, "QBO Item selection is required to show returns.")
         End If
         If cbRoundUp.Checked Then
-            If cmbRoundUpItem.SelectedIndex < 0 OrElse (cmbRoundUpItem.SelectedIndex = 0 AndAlso (cmbRoundUpItem.Items.Count > 1 OrElse cmbRoundUpItem.SelectedItem.Name = "<Not Selected>")) Then
+            If cmbRoundUpItem.SelectedIndex < 0 OrElse (cmbRoundUpItem.SelectedIndex = 0 AndAlso (cmbRoundUpItem.Items.Count > 1 OrElse cmbRoundUpItem.SelectedItem.FullyQualifiedName = "<Not Selected>")) Then
                 errorMsg = UpdateErrorMessage(errorMsg, "QBO Item selection is required to show the Round Up.")
             End If
         End If
 
-        If cmbAdjItem.SelectedIndex < 0 OrElse (cmbAdjItem.SelectedIndex = 0 And (cmbAdjItem.Items.Count > 1 Or cmbAdjItem.SelectedItem.Name = "<Not Selected>")) Then
+        If cmbAdjItem.SelectedIndex < 0 OrElse (cmbAdjItem.SelectedIndex = 0 And (cmbAdjItem.Items.Count > 1 Or cmbAdjItem.SelectedItem.FullyQualifiedName = "<Not Selected>")) Then
             errorMsg = UpdateErrorMessage(errorMsg, "QBO Adjustment Item selection is required.")
         End If
-        If cmbTipsItem.SelectedIndex < 0 OrElse (cmbTipsItem.SelectedIndex = 0 And (cmbTipsItem.Items.Count > 1 Or cmbTipsItem.SelectedItem.Name = "<Not Selected>")) Then
+        If cmbTipsItem.SelectedIndex < 0 OrElse (cmbTipsItem.SelectedIndex = 0 And (cmbTipsItem.Items.Count > 1 Or cmbTipsItem.SelectedItem.FullyQualifiedName = "<Not Selected>")) Then
             errorMsg = UpdateErrorMessage(errorMsg, "QBO Tips Item selection is required.")
         End If
-        If cmbDeliveryDiscountItem.SelectedIndex < 0 OrElse (cmbDeliveryDiscountItem.SelectedIndex = 0 And (cmbDeliveryDiscountItem.Items.Count > 1 Or cmbDeliveryDiscountItem.SelectedItem.Name = "<Not Selected>")) Then
+        If cmbDeliveryDiscountItem.SelectedIndex < 0 OrElse (cmbDeliveryDiscountItem.SelectedIndex = 0 And (cmbDeliveryDiscountItem.Items.Count > 1 Or cmbDeliveryDiscountItem.SelectedItem.FullyQualifiedName = "<Not Selected>")) Then
             errorMsg = UpdateErrorMessage(errorMsg, "QBO Delivery Discount Item selection is required.")
         End If
 
@@ -231,20 +231,20 @@ Partial Public Class AppSettingsTree
 
         ' Bill and cash-drop mappings are checked only when those processing flags are set.
         If processingBills Then
-            If cmbBillAPAccount.SelectedIndex < 0 OrElse (cmbBillAPAccount.SelectedIndex = 0 And (cmbBillAPAccount.Items.Count > 1 Or cmbBillAPAccount.SelectedItem.Name = "<Not Selected>")) Then
+            If cmbBillAPAccount.SelectedIndex < 0 OrElse (cmbBillAPAccount.SelectedIndex = 0 And (cmbBillAPAccount.Items.Count > 1 Or cmbBillAPAccount.SelectedItem.FullyQualifiedName = "<Not Selected>")) Then
                 errorMsg = UpdateErrorMessage(errorMsg, "QBO Bill A/P Account selection is required.")
             End If
-            If cmbBillExciseCOGSAccount.SelectedIndex < 0 OrElse (cmbBillExciseCOGSAccount.SelectedIndex = 0 And (cmbBillExciseCOGSAccount.Items.Count > 1 Or cmbBillExciseCOGSAccount.SelectedItem.Name = "<Not Selected>")) Then
+            If cmbBillExciseCOGSAccount.SelectedIndex < 0 OrElse (cmbBillExciseCOGSAccount.SelectedIndex = 0 And (cmbBillExciseCOGSAccount.Items.Count > 1 Or cmbBillExciseCOGSAccount.SelectedItem.FullyQualifiedName = "<Not Selected>")) Then
                 errorMsg = UpdateErrorMessage(errorMsg, "QBO Bill Excise COGS Account selection is required.")
             End If
-            ' Bill date items are compared as strings, not by Name.
+            ' Bill date items are compared as strings, not by FullyQualifiedName.
             If cmbBillDate.SelectedIndex < 0 OrElse (cmbBillDate.SelectedIndex = 0 And (cmbBillDate.Items.Count > 1 Or cmbBillDate.SelectedItem = "<Not Selected>")) Then
                 errorMsg = UpdateErrorMessage(errorMsg, "Bill Date selection is required.")
             End If
         End If
 
         If processingCashDrop Then
-            If cmbDropClearingAccount.SelectedIndex < 0 OrElse (cmbDropClearingAccount.SelectedIndex = 0 And (cmbDropClearingAccount.Items.Count > 1 Or cmbDropClearingAccount.SelectedItem.Name = "<Not Selected>")) Then
+            If cmbDropClearingAccount.SelectedIndex < 0 OrElse (cmbDropClearingAccount.SelectedIndex = 0 And (cmbDropClearingAccount.Items.Count > 1 Or cmbDropClearingAccount.SelectedItem.FullyQualifiedName = "<Not Selected>")) Then
                 errorMsg = UpdateErrorMessage(errorMsg, "QBO Asset Clearing Account selection is required.")
             End If
         End If

@@ -570,8 +570,8 @@ Partial Public Class AppSettingsTree
     End Sub
 
     Private Sub cmbBillDate_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbBillDate.SelectedIndexChanged
-        ' Both conditions are always evaluated because And does not short-circuit. The check still
-        ' keeps the assignment from running before an entity is loaded.
+        ' Both conditions are always evaluated because And does not short-circuit. The Entity page
+        ' replaces currentEntity when it is first shown.
         If Not initializing And Not IsNothing(currentEntity) Then
             currentEntity.BillDate = CStr(cmbBillDate.SelectedItem)
         End If

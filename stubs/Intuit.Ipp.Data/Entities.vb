@@ -49,7 +49,6 @@ End Enum
 
 Public Class Account
     Inherits IntuitEntity
-    Public Property Name As String
     Public Property FullyQualifiedName As String
     Public Property AccountType As AccountTypeEnum
     Public Property Active As Boolean
@@ -57,7 +56,6 @@ End Class
 
 Public Class Item
     Inherits IntuitEntity
-    Public Property Name As String
     Public Property FullyQualifiedName As String
     Public Property Type As ItemTypeEnum
     Public Property Active As Boolean

@@ -39,6 +39,7 @@ Public Class QBOnlineHelper
     End Class
 
     Private ReadOnly _folder As String
+    Private Const Latency As Integer = 100
 
     Private Shared ReadOnly JsonSettings As New JsonSerializerSettings With {
         .TypeNameHandling = TypeNameHandling.Auto,
@@ -72,21 +73,26 @@ Public Class QBOnlineHelper
         Return New AuthTicketInfo With {.realmId = realmId, .authTicket = Guid.NewGuid.ToString("N"), .refreshToken = Guid.NewGuid.ToString("N")}
     End Function
 
-    ''' <summary>Renews the tokens of an existing company; fails for an unknown one.</summary>
+    ''' <summary>
+    ''' Renews the tokens of an existing company; fails for an unknown one. Like the service, it
+    ''' answers on another thread, after a moment.
+    ''' </summary>
     Public Function getAuthTicketInfo(ati As AuthTicketInfo) As Task(Of AuthTicketInfo)
-        Try
-            CompanyFile(ati.realmId)
-            Return Task.FromResult(NewTicket(ati.realmId))
-        Catch ex As Exception
-            Return Task.FromException(Of AuthTicketInfo)(ex)
-        End Try
+        Return Task.Run(Function()
+                            Threading.Thread.Sleep(Latency)
+                            CompanyFile(ati.realmId)
+                            Return NewTicket(ati.realmId)
+                        End Function)
     End Function
 
     ''' <summary>The sign-in service is not rebuilt: the first company in the folder signs in.</summary>
     Public Function getAuthTicketInfoFromLogin(environment As String) As Task(Of AuthTicketInfo)
-        Dim files = If(Directory.Exists(_folder), Directory.GetFiles(_folder, "*.json"), New String() {})
-        Array.Sort(files)
-        Return Task.FromResult(If(files.Length = 0, New AuthTicketInfo, NewTicket(Path.GetFileNameWithoutExtension(files(0)))))
+        Return Task.Run(Function()
+                            Threading.Thread.Sleep(Latency)
+                            Dim files = If(Directory.Exists(_folder), Directory.GetFiles(_folder, "*.json"), New String() {})
+                            Array.Sort(files)
+                            Return If(files.Length = 0, New AuthTicketInfo, NewTicket(Path.GetFileNameWithoutExtension(files(0))))
+                        End Function)
     End Function
 
     Public Function GetQBOCompanyPreferences(ati As AuthTicketInfo) As Preferences

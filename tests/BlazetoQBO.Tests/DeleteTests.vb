@@ -7,7 +7,7 @@ Public Class DeleteTests
         Using boxes As New Dialogs
             boxes.OnForm = Sub(f)
                                Dim dialog = DirectCast(f, DeleteTransactions)
-                               dialog.cmbSelectLocation.SelectedIndex = 1
+                               Pick(dialog.cmbSelectLocation, 1)
                                act(dialog)
                                dialog.Close()
                            End Sub

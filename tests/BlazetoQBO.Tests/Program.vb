@@ -52,6 +52,15 @@ Friend Module Program
 
     ''' <summary>Raises a control's Click as a user's click would, also while its form is not shown.</summary>
     Friend Sub Click(control As Control)
+        Dim ui = UiContext.Current
         control.GetType.GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(control, {EventArgs.Empty})
+        ui.WaitAll()
+    End Sub
+
+    ''' <summary>Changes a selection as a user's pick would, and waits for what it starts.</summary>
+    Friend Sub Pick(list As ListControl, index As Integer)
+        Dim ui = UiContext.Current
+        list.SelectedIndex = index
+        ui.WaitAll()
     End Sub
 End Module

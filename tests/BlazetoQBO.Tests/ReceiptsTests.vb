@@ -45,7 +45,8 @@ Public Class ReceiptsTests
         main.cbCutoffDate.Checked = True
         main.dtpCutoffDate.Value = FirstDay
         Using boxes As New Dialogs
-            CType(main.GetType.GetMethod("AutoProcess", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main, Nothing), Task).Wait()
+            Dim ui = UiContext.Current
+            ui.WaitAll(CType(main.GetType.GetMethod("AutoProcess", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main, Nothing), Task))
             Assert.Empty(boxes.Texts)
         End Using
         Assert.Equal({FirstDay}, Invoices.Keys)
