@@ -43,14 +43,84 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
+    Public Sub GeneralSaveKeepsTheFolderAndLogOptions()
+        NewDataFolder()
+        Dim folder = IO.Directory.CreateDirectory(IO.Path.Combine(Settings.CommonDataFolder, "Shared")).FullName
+        Using boxes As New Dialogs
+            Dim tree = OpenSettings("General")
+            tree.txtSharedFolder.Text = folder
+            tree.txtLogRetention.Text = "45"
+            tree.cbTrxLogging.Checked = True
+            Click(tree.btnSave)
+            Click(tree.btnExit)
+            Assert.Empty(boxes.Texts)
+        End Using
+        Assert.Equal(folder, Settings.CommonDataFolder)
+        Dim saved = New AppSettings(folder)
+        Assert.Equal(45, saved.LogFileRetention)
+        Assert.True(saved.TrxLogging)
+    End Sub
+
+    <Fact>
     Public Sub PickingAnEntityLoadsItsCompanyLists()
         Using boxes As New Dialogs
             Dim tree = OpenEntity(NewEntity())
-            For Each c In {tree.cmbSalesRecCustomer, tree.cmbQBClass, tree.cmbQBDepartment, tree.cmbDiscountItem, tree.cmbBillAPAccount, tree.cmbBillExciseCOGSAccount, tree.cmbBillFeesAccount, tree.cmbDepositToAcct}
-                Console.WriteLine(c.Name & ": " & Names(c) & " -> " & CStr(c.SelectedValue))
-            Next
-            Console.WriteLine(boxes.All)
+            Assert.Equal("<Not Selected>,Blaze Daily Sales,Walk-in Customer", Names(tree.cmbSalesRecCustomer))
+            Assert.Equal("<Not Selected>,Petaluma,Santa Rosa", Names(tree.cmbQBClass))
+            Assert.Equal("Accounts Payable", Names(tree.cmbBillAPAccount))
+            Assert.DoesNotContain("Retired Item", Names(tree.cmbDiscountItem))
+            Assert.DoesNotContain("Flower Sales", Names(tree.cmbDiscountItem))
+            ' The entity's saved choices are selected again.
+            Assert.Equal({"70", "50", "60", "20", "7", "8", "9"},
+                         {tree.cmbSalesRecCustomer, tree.cmbQBClass, tree.cmbQBDepartment, tree.cmbDiscountItem,
+                          tree.cmbBillAPAccount, tree.cmbBillExciseCOGSAccount, tree.cmbBillFeesAccount}.Select(Function(c) CStr(c.SelectedValue)))
+            tree.Close()
+            Assert.Empty(boxes.Texts)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TestApiChecksTheShopKey()
+        Using boxes As New Dialogs
+            Dim tree = OpenEntity(NewEntity())
+            Click(tree.btnAPITest)
+            Assert.Equal("API Connection Successful", boxes.All)
+            Assert.True(tree.lnkMapPayments.Enabled)
+
+            tree.txtShopKey.Text = "NOT-A-SHOP"
+            Dim refused = Assert.Throws(Of Reflection.TargetInvocationException)(Sub() Click(tree.btnAPITest))
+            Assert.Contains("Test Connection Failed: Invalid shop key", refused.InnerException.Message)
             tree.Close()
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub UpdateSavesTheEntity()
+        Using boxes As New Dialogs
+            Dim tree = OpenEntity(NewEntity())
+            tree.cmbSalesRecCustomer.SelectedValue = "71"
+            Click(tree.btnEntityAddUpdate)
+            tree.Close()
+            Assert.Empty(boxes.Texts)
+        End Using
+        Assert.Equal("71", SavedEntity.QBReceiptCustomerItemID)
+        Assert.Equal(ShopKey, SavedEntity.ShopKey)
+    End Sub
+
+    <Fact>
+    Public Sub AddNamesWhatIsMissing()
+        Using boxes As New Dialogs
+            Dim tree = OpenEntity(NewEntity())
+            Click(tree.btnEntityClear)
+            tree.txtEntityName.Text = "santa rosa"
+            Click(tree.btnEntityAddUpdate)
+            tree.Close()
+            For Each problem In {"Shop Key is required.", "QuickBooks File selection is required.", "Entity Name is already used.",
+                                 "QBO Invoice Customer selection is required.", "QBO Discount Item selection is required.",
+                                 "QBO Tips Item selection is required.", "QBO Bill A/P Account selection is required."}
+                Assert.Contains(problem, boxes.All)
+            Next
+        End Using
+        Assert.Single(New AppSettings(Settings.CommonDataFolder).BlazeEntitySettings)
     End Sub
 End Class
