@@ -12,6 +12,9 @@ Friend Module SampleShop
     Friend ReadOnly FirstDay As New Date(2026, 12, 1)
     Friend ReadOnly SecondDay As New Date(2026, 12, 2)
 
+    ''' <summary>The stand-in's data folder: a copy of the sample's, which a test may add shops to.</summary>
+    Friend ReadOnly BlazeData As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath, "BlazetoQBO.Tests", Guid.NewGuid.ToString("N"))).FullName
+
     Private ReadOnly Server As New Lazy(Of HttpListener)(
         Function()
             Dim probe As New Sockets.TcpListener(IPAddress.Loopback, 0)
@@ -19,7 +22,10 @@ Friend Module SampleShop
             Dim port = CType(probe.LocalEndpoint, IPEndPoint).Port
             probe.Stop()
             Environment.SetEnvironmentVariable("BLAZE_API_URL", "http://127.0.0.1:" & port & "/api/v1/partner/")
-            Return BlazePartnerServer.BlazePartnerServer.Start(port, Path.Combine(Path.GetDirectoryName(GetType(SampleShop).Assembly.Location), "BlazeData"))
+            For Each shop In Directory.GetFiles(Path.Combine(Path.GetDirectoryName(GetType(SampleShop).Assembly.Location), "BlazeData"))
+                File.Copy(shop, Path.Combine(BlazeData, Path.GetFileName(shop)))
+            Next
+            Return BlazePartnerServer.BlazePartnerServer.Start(port, BlazeData)
         End Function)
 
     Friend Sub StartBlaze()

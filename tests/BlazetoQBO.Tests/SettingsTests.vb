@@ -123,4 +123,120 @@ Public Class SettingsTests
         End Using
         Assert.Single(New AppSettings(Settings.CommonDataFolder).BlazeEntitySettings)
     End Sub
+
+    ''' <summary>Opens a mapping dialog from its link and hands it to act, then updates the entity.</summary>
+    Private Shared Function MapAndUpdate(Of T As Form)(entity As BlazeEntity, link As Func(Of AppSettingsTree, LinkLabel), act As Action(Of T)) As String
+        Using boxes As New Dialogs
+            Dim tree = OpenEntity(entity)
+            boxes.OnForm = Sub(f) act(DirectCast(f, T))
+            Dim clicked = link(tree)
+            clicked.GetType.GetMethod("OnLinkClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+                Invoke(clicked, {New LinkLabelLinkClickedEventArgs(clicked.Links(0))})
+            Click(tree.btnEntityAddUpdate)
+            tree.Close()
+            Return boxes.All
+        End Using
+    End Function
+
+    Private Shared Sub SetColumn(grid As DataGridView, column As String, value As Object)
+        For Each row In grid.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow)
+            row.Cells(column).Value = value
+        Next
+    End Sub
+
+    Private Shared Function Column(grid As DataGridView, name As String) As String
+        Return String.Join(",", grid.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) CStr(r.Cells(name).Value)))
+    End Function
+
+    <Fact>
+    Public Sub ProductsMapListsActiveCategoriesAndKeepsTheChoices()
+        Dim entity = NewEntity()
+        entity.ProductXref = Nothing
+        Dim listed As String = ""
+        Dim shown = MapAndUpdate(Of ProductItemMap)(entity, Function(t) t.lnkMapProducts,
+            Sub(map)
+                Click(map.btnRefresh)
+                listed = Column(map.dgvProductMap, "Blaze Product Type")
+                SetColumn(map.dgvProductMap, "QB Item", "40")
+                SetColumn(map.dgvProductMap, "QB Cost of Goods Sold", "5")
+                Click(map.btnUpdate)
+            End Sub)
+        Assert.Equal("", shown)
+        Assert.Equal("Flower,Edibles,Old Stock", listed)
+        Assert.Equal({"Edibles=40/5", "Flower=40/5", "Old Stock=40/5"}, SavedEntity.ProductXref.Select(Function(x) x.BlazeValue & "=" & x.QBItemListID & "/" & x.QBCostOfGoodsSoldListID))
+    End Sub
+
+    <Fact>
+    Public Sub DuplicateRowInAMapIsRefused()
+        Dim shown = MapAndUpdate(Of ProductItemMap)(NewEntity(), Function(t) t.lnkMapProducts,
+            Sub(map)
+                Dim added = map.dgvProductMap.Rows.Add()
+                map.dgvProductMap.Rows(added).Cells("Blaze Product Type").Value = "flower"
+                map.dgvProductMap.Rows(added).Cells("QB Item").Value = "40"
+                map.dgvProductMap.Rows(added).Cells("QB Cost of Goods Sold").Value = "5"
+                Click(map.btnUpdate)
+                map.Close()
+            End Sub)
+        Assert.Contains("The Blaze Product 'flower' is already in the cross reference table.", shown)
+        Assert.Equal(2, SavedEntity.ProductXref.Count)
+    End Sub
+
+    <Fact>
+    Public Sub InventoryAssetMapKeepsTheChoices()
+        Dim entity = NewEntity()
+        entity.InvAssetProductXref = Nothing
+        Dim shown = MapAndUpdate(Of InvAssetAcctMap)(entity, Function(t) t.LnkMapInvAssetAccts,
+            Sub(map)
+                Click(map.btnRefresh)
+                SetColumn(map.dgvInvAssetMap, "QB Inventory Asset", "3")
+                Click(map.btnUpdate)
+            End Sub)
+        Assert.Equal("", shown)
+        Assert.Equal({"Edibles=3", "Flower=3", "Old Stock=3"}, SavedEntity.InvAssetProductXref.Select(Function(x) x.BlazeValue & "=" & x.QbInventoryAssetListID))
+    End Sub
+
+    <Fact>
+    Public Sub PaymentMapListsTheLastMonthsPaymentTypes()
+        ' A shop whose sample sales were made yesterday, inside the month the dialog looks at.
+        Dim shop = Newtonsoft.Json.Linq.JObject.Parse(IO.File.ReadAllText(IO.Path.Combine(BlazeData, ShopKey & ".json")))
+        For Each sale In shop("transactions")
+            sale("processedTime") = CLng((Date.Today.AddDays(-1).AddHours(12) - New DateTime(1970, 1, 1)).TotalMilliseconds)
+        Next
+        IO.File.WriteAllText(IO.Path.Combine(BlazeData, "RECENT-SHOP.json"), shop.ToString)
+        Dim entity = NewEntity()
+        entity.ShopKey = "RECENT-SHOP"
+        entity.PaymentItemXref = Nothing
+        Dim listed As String = ""
+        Dim shown = MapAndUpdate(Of PaymentItemMap)(entity, Function(t) t.lnkMapPayments,
+            Sub(map)
+                Click(map.btnGetPaymentMethods)
+                listed = Column(map.dgvPaymentItemMap, "Blaze Payment Type")
+                SetColumn(map.dgvPaymentItemMap, "QB Payment Method", "80")
+                SetColumn(map.dgvPaymentItemMap, "QB Deposit Acct", "2")
+                SetColumn(map.dgvPaymentItemMap, "QB Offset Item", "35")
+                SetColumn(map.dgvPaymentItemMap, "QB Refund Item", "36")
+                Click(map.btnUpdate)
+            End Sub)
+        Assert.Equal("", shown)
+        Assert.Equal("Cash,Credit Card,Debit Card", listed)
+        Assert.Equal({"Cash=80", "Credit Card=80", "Debit Card=80"}, SavedEntity.PaymentItemXref.Select(Function(x) x.BlazeValue & "=" & x.QBPaymentMethodListID))
+    End Sub
+
+    <Fact>
+    Public Sub TaxMapOffersEachTaxAndKeepsTheChoices()
+        Dim entity = NewEntity()
+        entity.TaxItemXref = Nothing
+        Dim listed As String = ""
+        Dim shown = MapAndUpdate(Of TaxItemMap)(entity, Function(t) t.lnkMapTaxes,
+            Sub(map)
+                listed = Column(map.dgvTaxItemMap, "Blaze Tax")
+                SetColumn(map.dgvTaxItemMap, "QB Tax Item", "31")
+                SetColumn(map.dgvTaxItemMap, "Include", True)
+                Click(map.btnUpdate)
+            End Sub)
+        Assert.Equal("", shown)
+        Assert.Equal("City,State,County,Federal,AL Excise,NAL Excise", listed)
+        Assert.All(SavedEntity.TaxItemXref, Sub(x) Assert.True(x.Include AndAlso x.QBListID = "31"))
+        Assert.Equal(6, SavedEntity.TaxItemXref.Count)
+    End Sub
 End Class
