@@ -311,9 +311,9 @@ Module AppMethodHelper
 
         ' The date in each name is fixed when this runs, so every entry goes to that day's file
         ' until this is called again. Only the processing log has an underscore before the date,
-        ' for example Processing_yyyyMMdd.Log, so search patterns for old logs must follow these
+        ' for example Processing_yyyyMMdd.log, so search patterns for old logs must follow these
         ' exact prefixes.
-        logFile = logFolder & "\Processing_" & DateTime.Now.ToString("yyyyMMdd") & ".Log"
+        logFile = logFolder & "\Processing_" & DateTime.Now.ToString("yyyyMMdd") & ".log"
         paymentLogFile = logFolder & "\Payment_Log" & DateTime.Now.ToString("yyyyMMdd") & ".csv"
         itemLogFile = logFolder & "\Item_Log" & DateTime.Now.ToString("yyyyMMdd") & ".csv"
         taxLogFile = logFolder & "\Tax_Log" & DateTime.Now.ToString("yyyyMMdd") & ".csv"

@@ -32,4 +32,29 @@ Public Class StartTests
         Assert.Contains("Product Verification Login failed.", ReadLog)
         Assert.False(main.Visible)
     End Sub
+
+    <Fact>
+    Public Sub FirstRunSetupAsksForTheSharedFolder()
+        Dim folder = NewDataFolder()
+        Settings.CommonDataFolder = ""
+        Dim pages As New List(Of String)
+        Using boxes As New Dialogs(DialogResult.Yes)
+            boxes.OnForm = Sub(f)
+                               Dim tree = DirectCast(f, AppSettingsTree)
+                               pages.Add(String.Join(",", tree.tvSettings.Nodes.Cast(Of TreeNode).SelectMany(Function(n) n.Nodes.Cast(Of TreeNode)).Select(Function(n) n.Text)))
+                               If pages.Count = 1 Then
+                                   tree.txtSharedFolder.Text = folder
+                                   Click(tree.btnSave)
+                               End If
+                               tree.Close()
+                           End Sub
+            Blaze_to_QBO.My.MyProject.Forms.Main = Nothing
+            Dim main = Blaze_to_QBO.My.MyProject.Forms.Main
+            main.GetType.GetMethod("ResetForm", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main, Nothing)
+            Assert.Contains("The setup process is incomplete. Do you want to complete the setup?", boxes.All)
+        End Using
+        Assert.Equal({"General", "General,QB Files,Entity"}, pages)
+        Assert.Equal(folder, Settings.CommonDataFolder)
+        Assert.True(IO.File.Exists(AppMethodHelper.strXMLAppSettingsFullFileName))
+    End Sub
 End Class
