@@ -501,8 +501,7 @@ Partial Public Class AppSettingsTree
     End Sub
 
     ''' <summary>
-    ''' The tooltip raised while drawing items is hidden when the list closes. cmbTipsItem and
-    ''' cmbDeliveryDiscountItem are wired through DropDownStyleChanged.
+    ''' The tooltip raised while drawing items is hidden when the list closes.
     ''' </summary>
     Private Sub cmbEntityQBFile_DropDownClosed(ByVal sender As System.Object, ByVal e As System.EventArgs) _
    Handles _
@@ -510,8 +509,8 @@ Partial Public Class AppSettingsTree
        cmbReturnItem.DropDownClosed, cmbDiscountItem.DropDownClosed, cmbTotalSalesOffestItem.DropDownClosed,
        cmbSubtotalItem.DropDownClosed, cmbSalesRecCustomer.DropDownClosed, cmbQBDepartment.DropDownClosed,
        cmbRoundUpItem.DropDownClosed, cmbBillFeesAccount.DropDownClosed, cmbAdjItem.DropDownClosed,
-       cmbTipsItem.DropDownStyleChanged, cmbLoyaltyItem.DropDownClosed, cmbDeliveryFeesItem.DropDownClosed,
-       cmbDeliveryDiscountItem.DropDownStyleChanged,
+       cmbTipsItem.DropDownClosed, cmbLoyaltyItem.DropDownClosed, cmbDeliveryFeesItem.DropDownClosed,
+       cmbDeliveryDiscountItem.DropDownClosed,
         cmbBillAPAccount.DropDownClosed, cmbBillOverrideAccount.DropDownClosed, cmbDropClearingAccount.DropDownClosed,
         cmbInvAdjustCOGSAccount.DropDownClosed, cmbInvAdjustInvAssetAccount.DropDownClosed, cmbQBClass.DropDownClosed,
         cmbBillExciseCOGSAccount.DropDownClosed, cmbCardFeesItem.DropDownClosed

@@ -18,12 +18,17 @@ Public Class ReceiptsTests
 
         Dim posted = Invoices()
         Assert.Equal(109.84D, posted(FirstDay).TotalAmt)
-        Assert.Equal(127.05D, posted(SecondDay).TotalAmt)
+        Assert.Equal(128.55D, posted(SecondDay).TotalAmt)
         Assert.Equal("70", posted(FirstDay).CustomerRef.Value)
         Assert.Equal("50", posted(FirstDay).ClassRef.Value)
         ' Day one: cash less change and the cash refund, the card with its tip, the debit delivery.
         Assert.Equal("80=54.00 81=18.53 82=37.31", Payments(FirstDay))
-        Assert.Equal("80=101.00 81=26.05", Payments(SecondDay))
+        Assert.Equal("80=101.00 81=27.55", Payments(SecondDay))
+        ' Each tax of the day goes to its item: city, county, state, federal, AL and NAL excise.
+        Assert.Equal({"29=1.20", "30=0.60", "31=4.35", "32=0.50", "33=1.00", "34=9.00"},
+                     posted(SecondDay).Line.Where(Function(l) TypeOf l.AnyIntuitObject Is SalesItemLineDetail).
+                         Select(Function(l) CType(l.AnyIntuitObject, SalesItemLineDetail).ItemRef.Value & "=" & l.Amount.ToString("0.00")).
+                         Where(Function(l) l >= "29" AndAlso l < "35").OrderBy(Function(l) l))
         Dim payment = Query(Of Payment)("SELECT * FROM Payment").First
         Assert.Equal(LineDetailTypeEnum.PaymentLineDetail, payment.Line.Single.DetailType)
         Assert.Equal(posted(FirstDay).Id, payment.Line.Single.LinkedTxn.Single.TxnId)
