@@ -395,6 +395,8 @@ Partial Public Class AppSettingsTree
         ' The DataSource is cleared first so the list box rebinds to the re-sorted list. The
         ' selection is then cleared with initializing raised.
         lbQBFiles.DataSource = Nothing
+        ' A new binding context, so a list that has shrunk is not read at its old position.
+        lbQBFiles.BindingContext = New BindingContext
         lbQBFiles.DataSource = qbFileInfoList
         lbQBFiles.DisplayMember = "QBCompanyname"
         lbQBFiles.ValueMember = "Id"

@@ -35,8 +35,8 @@ Partial Public Class AppSettingsTree
             Else
                 cbTrxLogging.Checked = False
             End If
-            'save Quickbooks file info with <None> excluded. Or, if no Quickbooks info, then save existing Quickbooks info
-            If qbFileInfoList Is Nothing OrElse qbFileInfoList.Count = 0 Then
+            'save Quickbooks file info with <None> excluded. Or, if the list was never loaded, then save existing Quickbooks info
+            If qbFileInfoList Is Nothing Then
                 settingsToSave.QBFileInfoList = appSettings.QBFileInfoList
             Else
                 Dim saveInfoList As New List(Of QBFileInfo)
@@ -48,7 +48,7 @@ Partial Public Class AppSettingsTree
             End If
 
             ' save entity info
-            If entitySettingsList Is Nothing OrElse entitySettingsList.Count = 0 Then
+            If entitySettingsList Is Nothing Then
                 settingsToSave.BlazeEntitySettings = appSettings.BlazeEntitySettings
             Else
                 settingsToSave.BlazeEntitySettings = entitySettingsList

@@ -315,6 +315,8 @@ Partial Public Class AppSettingsTree
 		' Setting DataSource to the same plain List again does not refresh the box, so it is set
 		' to Nothing first to force the rebuild.
 		lbEntity.DataSource = Nothing
+		' A new binding context, so a list that has shrunk is not read at its old position.
+		lbEntity.BindingContext = New BindingContext
 		lbEntity.DataSource = entitySettingsList
 		lbEntity.DisplayMember = "EntityName"
 		lbEntity.ValueMember = "Id"

@@ -108,6 +108,21 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
+    Public Sub RemoveTakesAwayTheLastEntityAndCompany()
+        Using boxes As New Dialogs
+            Dim tree = OpenEntity(NewEntity())
+            Click(tree.btnEntityDelete)
+            Assert.Empty(New AppSettings(Settings.CommonDataFolder).BlazeEntitySettings)
+            tree.tvSettings.SelectedNode = tree.tvSettings.Nodes.Cast(Of TreeNode).SelectMany(Function(n) n.Nodes.Cast(Of TreeNode)).First(Function(n) n.Text = "QB Files")
+            tree.lbQBFiles.SelectedIndex = 0
+            Click(tree.btnDelete)
+            Assert.Empty(New AppSettings(Settings.CommonDataFolder).QBFileInfoList)
+            tree.Close()
+            Assert.Empty(boxes.Texts)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub AddNamesWhatIsMissing()
         Using boxes As New Dialogs
             Dim tree = OpenEntity(NewEntity())
