@@ -212,7 +212,7 @@ Partial Public Class AppSettingsTree
         If cbBreakoutAdultMedical.Checked Then
             If cmbGroupAdultMedicalBy.SelectedIndex < 0 Then
                 errorMsg = UpdateErrorMessage(errorMsg, "Adult/Medical grouping is required")
-            ElseIf cmbGroupAdultMedicalBy.SelectedValue = "Class" Then
+            ElseIf cmbGroupAdultMedicalBy.SelectedItem = "Class" Then
                 If Not classTrackingByLine Then errorMsg = UpdateErrorMessage(errorMsg, "QBO Company settings for Class Tracking per row must be enabled.")
             End If
             If String.IsNullOrEmpty(txtAdultUseSuffix.Text) Then errorMsg = UpdateErrorMessage(errorMsg, "Adult Use Suffix is required.")

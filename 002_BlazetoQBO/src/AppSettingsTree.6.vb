@@ -370,7 +370,7 @@ Partial Public Class AppSettingsTree
         End If
 
         ' ActiveQBORealmID is set here for every selection, including an empty one.
-        AppMethodHelper.ActiveQBORealmID = Me.currentEntity.EntityName
+        AppMethodHelper.ActiveQBORealmID = Me.currentEntity.QBORealmID
 
         ' Product, payment and tax mapping need a ledger file, so the links are enabled only when
         ' a realm is set. The visited state is reset either way.

@@ -128,11 +128,15 @@ Public Class SettingsTests
             Dim tree = OpenEntity(NewEntity())
             Click(tree.btnEntityClear)
             tree.txtEntityName.Text = "santa rosa"
+            tree.cbBreakoutAdultMedical.Checked = True
+            tree.cmbGroupAdultMedicalBy.SelectedItem = "Class"
             Click(tree.btnEntityAddUpdate)
             tree.Close()
             For Each problem In {"Shop Key is required.", "QuickBooks File selection is required.", "Entity Name is already used.",
                                  "QBO Invoice Customer selection is required.", "QBO Discount Item selection is required.",
-                                 "QBO Tips Item selection is required.", "QBO Bill A/P Account selection is required."}
+                                 "QBO Tips Item selection is required.", "QBO Bill A/P Account selection is required.",
+                                 "QBO Company settings for Class Tracking per row must be enabled.", "Adult Use Suffix is required.",
+                                 "Medical 3rd Party selection is required"}
                 Assert.Contains(problem, boxes.All)
             Next
         End Using
