@@ -142,21 +142,21 @@ Public Class QBOnlineHelper
     ''' <summary>Stores the entity under a new Id, with the totals and numbers QuickBooks fills in.</summary>
     Public Function Add(Of T)(ati As AuthTicketInfo, entity As T) As T
         Dim company = Load(ati)
-        Dim stored As Object = entity
+        Dim stored = CType(CObj(entity), IntuitEntity)
         stored.Id = company.NextId.ToString
         company.NextId += 1
-        If TypeOf stored Is Transaction AndAlso stored.Line IsNot Nothing Then
-            For Each line As Line In stored.Line
-                line.Amount = Math.Round(line.Amount, 2)
-            Next
-        End If
-        If TypeOf stored Is SalesTransaction Then
-            Dim sale = CType(stored, SalesTransaction)
-            sale.TotalAmt = sale.Line.Where(Function(l) l.DetailType = LineDetailTypeEnum.SalesItemLineDetail).Sum(Function(l) l.Amount)
+        Dim lines = If(TryCast(stored, Transaction)?.Line, New Line() {})
+        For Each line As Line In lines
+            line.Amount = Math.Round(line.Amount, 2)
+        Next
+        Dim sale = TryCast(stored, SalesTransaction)
+        If sale IsNot Nothing Then
+            sale.TotalAmt = lines.Where(Function(l) l.DetailType = LineDetailTypeEnum.SalesItemLineDetail).Sum(Function(l) l.Amount)
             If String.IsNullOrEmpty(sale.DocNumber) Then sale.DocNumber = sale.Id
         End If
-        If TypeOf stored Is Bill Then stored.TotalAmt = CType(stored, Bill).Line.Sum(Function(l) l.Amount)
-        If TypeOf stored Is NameBase AndAlso String.IsNullOrEmpty(stored.FullyQualifiedName) Then stored.FullyQualifiedName = stored.DisplayName
+        If TypeOf stored Is Bill Then CType(stored, Bill).TotalAmt = lines.Sum(Function(l) l.Amount)
+        Dim name = TryCast(stored, NameBase)
+        If name IsNot Nothing AndAlso String.IsNullOrEmpty(name.FullyQualifiedName) Then name.FullyQualifiedName = name.DisplayName
         EntityList(Of T)(company).Add(entity)
         Save(ati, company)
         Return entity

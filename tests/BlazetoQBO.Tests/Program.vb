@@ -46,6 +46,19 @@ Friend Module Program
         Return If(File.Exists(AppMethodHelper.logFile), File.ReadAllText(AppMethodHelper.logFile), "")
     End Function
 
+    ''' <summary>Calls one of the program's private methods, the way its own code calls it.</summary>
+    Friend Function CallPrivate(target As Object, name As String, ParamArray args As Object()) As Object
+        Return target.GetType.GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(target, args)
+    End Function
+
+    ''' <summary>The main window after a start behind the licence check: ResetForm has run.</summary>
+    Friend Function ResetMain() As Main
+        Blaze_to_QBO.My.MyProject.Forms.Main = Nothing
+        Dim main = Blaze_to_QBO.My.MyProject.Forms.Main
+        CallPrivate(main, "ResetForm")
+        Return main
+    End Function
+
     Friend Sub SetField(target As Object, name As String, value As Object)
         target.GetType.GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(target, value)
     End Sub
@@ -53,7 +66,7 @@ Friend Module Program
     ''' <summary>Raises a control's Click as a user's click would, also while its form is not shown.</summary>
     Friend Sub Click(control As Control)
         Dim ui = UiContext.Current
-        control.GetType.GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(control, {EventArgs.Empty})
+        CallPrivate(control, "OnClick", EventArgs.Empty)
         ui.WaitAll()
     End Sub
 

@@ -51,7 +51,7 @@ Public Class ReceiptsTests
         main.dtpCutoffDate.Value = FirstDay
         Using boxes As New Dialogs
             Dim ui = UiContext.Current
-            ui.WaitAll(CType(main.GetType.GetMethod("AutoProcess", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main, Nothing), Task))
+            ui.WaitAll(CType(CallPrivate(main, "AutoProcess"), Task))
             Assert.Empty(boxes.Texts)
         End Using
         Assert.Equal({FirstDay}, Invoices.Keys)

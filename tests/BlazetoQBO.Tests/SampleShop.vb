@@ -65,15 +65,17 @@ Friend Module SampleShop
         AppMethodHelper.appSettings = New AppSettings(Settings.CommonDataFolder)
     End Sub
 
-    ''' <summary>The main window after a start behind the licence check: ResetForm has run.</summary>
-    Friend Function OpenMain(entity As BlazeEntity) As Main
+    ''' <summary>The Blaze stand-in, the sample company and the entity saved as the program's setup.</summary>
+    Friend Sub SetUpShop(entity As BlazeEntity)
         StartBlaze()
         UseSampleCompany()
         SaveSetup(entity)
-        Blaze_to_QBO.My.MyProject.Forms.Main = Nothing
-        Dim main = Blaze_to_QBO.My.MyProject.Forms.Main
-        main.GetType.GetMethod("ResetForm", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main, Nothing)
-        Return main
+    End Sub
+
+    ''' <summary>The main window with the shop set up, after a start behind the licence check.</summary>
+    Friend Function OpenMain(entity As BlazeEntity) As Main
+        SetUpShop(entity)
+        Return ResetMain()
     End Function
 
     ''' <summary>

@@ -6,16 +6,18 @@ Public Class SettingsTests
         Dim tree As New AppSettingsTree
         tree.LoadSettings("", True)
         tree.Show()
-        tree.tvSettings.SelectedNode = tree.tvSettings.Nodes.Cast(Of TreeNode).SelectMany(Function(n) n.Nodes.Cast(Of TreeNode)).First(Function(n) n.Text = node)
-        Application.DoEvents()
+        ShowPage(tree, node)
         Return tree
     End Function
 
+    Private Shared Sub ShowPage(tree As AppSettingsTree, node As String)
+        tree.tvSettings.SelectedNode = tree.tvSettings.Nodes.Cast(Of TreeNode).SelectMany(Function(n) n.Nodes.Cast(Of TreeNode)).First(Function(n) n.Text = node)
+        Application.DoEvents()
+    End Sub
+
     ''' <summary>The Entity page with the sample entity picked from the list.</summary>
     Private Shared Function OpenEntity(entity As BlazeEntity) As AppSettingsTree
-        StartBlaze()
-        UseSampleCompany()
-        SaveSetup(entity)
+        SetUpShop(entity)
         Dim tree = OpenSettings("Entity")
         Pick(tree.lbEntity, 0)
         Return tree
@@ -113,7 +115,7 @@ Public Class SettingsTests
             Dim tree = OpenEntity(NewEntity())
             Click(tree.btnEntityDelete)
             Assert.Empty(New AppSettings(Settings.CommonDataFolder).BlazeEntitySettings)
-            tree.tvSettings.SelectedNode = tree.tvSettings.Nodes.Cast(Of TreeNode).SelectMany(Function(n) n.Nodes.Cast(Of TreeNode)).First(Function(n) n.Text = "QB Files")
+            ShowPage(tree, "QB Files")
             tree.lbQBFiles.SelectedIndex = 0
             Click(tree.btnDelete)
             Assert.Empty(New AppSettings(Settings.CommonDataFolder).QBFileInfoList)
@@ -149,8 +151,7 @@ Public Class SettingsTests
             Dim tree = OpenEntity(entity)
             boxes.OnForm = Sub(f) act(DirectCast(f, T))
             Dim clicked = link(tree)
-            clicked.GetType.GetMethod("OnLinkClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
-                Invoke(clicked, {New LinkLabelLinkClickedEventArgs(clicked.Links(0))})
+            CallPrivate(clicked, "OnLinkClicked", New LinkLabelLinkClickedEventArgs(clicked.Links(0)))
             Click(tree.btnEntityAddUpdate)
             tree.Close()
             Return boxes.All

@@ -48,9 +48,7 @@ Public Class StartTests
                                End If
                                tree.Close()
                            End Sub
-            Blaze_to_QBO.My.MyProject.Forms.Main = Nothing
-            Dim main = Blaze_to_QBO.My.MyProject.Forms.Main
-            main.GetType.GetMethod("ResetForm", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main, Nothing)
+            ResetMain()
             Assert.Contains("The setup process is incomplete. Do you want to complete the setup?", boxes.All)
         End Using
         Assert.Equal({"General", "General,QB Files,Entity"}, pages)
