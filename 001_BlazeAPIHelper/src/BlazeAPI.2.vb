@@ -109,7 +109,7 @@ Partial Public Class BlazeAPI
             Public Property completeAfter As System.Nullable(Of Long)
             Public Property addressUpdate As Boolean
             Public Property paymentEditedBy As Object
-            Public Property paymentEditedTime As System.Nullable(Of Integer)
+            Public Property paymentEditedTime As System.Nullable(Of Long)
             Public Property dejavooTerminalConfig As Object
             Public Property identifications As List(Of Object)
             Public Property assets As List(Of Object)
@@ -122,7 +122,7 @@ Partial Public Class BlazeAPI
             Public Property waivedStatus As Boolean
             Public Property waivedDate As System.Nullable(Of Long)
             Public Property message As Object
-            Public Property voidDate As Integer
+            Public Property voidDate As Long
             Public Property voidedByEmployeeId As Object
             Public Property sessionId As Object
             Public Property queueBlazePayId As Object

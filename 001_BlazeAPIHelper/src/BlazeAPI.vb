@@ -19,6 +19,7 @@ Partial Public Class BlazeAPI
             If CType(wr, HttpWebResponse).StatusDescription.ToUpper = "OK" Then
                 bResult = True
             End If
+            wr.Close()
         Catch ex As Exception
             Throw New Exception("Test Connection Failed: " & ex.Message & " " & ex.Source & " " & vbLf & vbLf & ex.StackTrace)
         End Try
@@ -38,18 +39,16 @@ Partial Public Class BlazeAPI
             wr = wReq.GetResponse
             Return wr
         Catch wex As WebException
-            ' Only a 400 whose message matches this exact text is ignored; the function then
-            ' returns Nothing, so callers must check for Nothing.
-            If wex.Message = "The remote server returned an error: (400) Bad Request." Then
-                ' ignore this.  the remote server needs some reworking.
-            Else
-                If wex.Status = WebExceptionStatus.ProtocolError Then
-                    ' A protocol error carries the server's reply body, which becomes the new
-                    ' exception's message; for other failures that message is empty.
-                    sList = New StreamReader(wex.Response.GetResponseStream()).ReadToEnd
-                End If
-                Throw New Exception(sList)
+            If wex.Status = WebExceptionStatus.ProtocolError Then
+                ' A protocol error, a 400 Bad Request among them, carries the server's reply
+                ' body, which becomes the new exception's message; for other failures that
+                ' message is empty.
+                Using reader As New StreamReader(wex.Response.GetResponseStream())
+                    sList = reader.ReadToEnd
+                End Using
+                wex.Response.Close()
             End If
+            Throw New Exception(sList)
         Catch ex As Exception
             Throw New Exception("GetResponse() Exception: " & ex.Message)
         End Try
@@ -94,8 +93,8 @@ Partial Public Class BlazeAPI
                                     "&skip=" & skip
             Try
                 Dim wr As WebResponse = BlazeAPI.GetWebResponse(_getTransactionEndpoint, PartnerKey, authKey, Params)
-                ' The response is checked for Nothing first because GetWebResponse returns Nothing
-                ' for an ignored 400.
+                ' GetWebResponse throws for an error status, a 400 among them, so only the
+                ' server's answer reaches these checks.
                 If wr IsNot Nothing AndAlso CType(wr, HttpWebResponse).StatusDescription.ToUpper = "OK" Then
                     updated = True
                 End If

@@ -42,7 +42,7 @@ Public Module BlazePartnerServer
         If String.IsNullOrEmpty(query("partner_key")) Then
             Reply(context, 401, "partner_key is required")
         ElseIf String.IsNullOrEmpty(query("Authorization")) OrElse Not File.Exists(shopFile) Then
-            Reply(context, 401, "Invalid shop key")
+            Reply(context, 400, "Invalid shop key")
         Else
             Dim shop = JObject.Parse(File.ReadAllText(shopFile))
             Select Case True
