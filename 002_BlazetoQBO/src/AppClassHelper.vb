@@ -56,8 +56,11 @@ Public Class AppClassHelper
         End Sub
         Sub Save(ByVal FullFileName As String)
             Try
+                ' The settings are written beside the file first, so a failed write leaves the
+                ' previous file in place.
+                Serialize(Of AppSettings)(Me, FullFileName & ".new")
                 If File.Exists(FullFileName) Then File.Delete(FullFileName)
-                Serialize(Of AppSettings)(Me, FullFileName)
+                File.Move(FullFileName & ".new", FullFileName)
             Catch ex As Exception
                 ' Callers get a plain Exception that carries only the original message.
                 Throw New Exception("Error saving the updated Settings data: " & ex.Message)
@@ -73,28 +76,31 @@ Public Class AppClassHelper
             XmlSettings.CloseOutput = True
 
             ' You could use a regular FileStream here as well.
-            Dim XmlWriter As XmlWriter = XmlWriter.Create(sConfigFilePath, XmlSettings)
-            xs.Serialize(XmlWriter, obj) ' Write our object to file
-            XmlWriter.Flush()
-            XmlWriter.Close()
+            Using XmlWriter As XmlWriter = XmlWriter.Create(sConfigFilePath, XmlSettings)
+                xs.Serialize(XmlWriter, obj) ' Write our object to file
+                XmlWriter.Flush()
+                XmlWriter.Close()
+            End Using
         End Sub
 
         Private Function Deserialize(Of T)(ByVal xml As String) As T
             Dim serialiser As XmlSerializer = New XmlSerializer(GetType(T))
-            Dim srInput As FileStream = New FileStream(xml, FileMode.Open)
-            Dim reader As New XmlTextReader(srInput)
-            ' With no resolver, external DTDs and entities referenced by the file are not fetched.
-            reader.XmlResolver = Nothing
-            ' This checks only that the root element fits the type. The file is not read any
-            ' further when it fails.
-            If (serialiser.CanDeserialize(reader)) Then
-                Dim ans As Object = DirectCast(serialiser.Deserialize(reader), T)
-                reader.Close()
-                Return ans
-            Else
-                reader.Close()
-                Return Nothing ' the XML document doesn't look right
-            End If
+            ' The file is closed however the read ends, a malformed file included.
+            Using srInput As FileStream = New FileStream(xml, FileMode.Open)
+                Dim reader As New XmlTextReader(srInput)
+                ' With no resolver, external DTDs and entities referenced by the file are not fetched.
+                reader.XmlResolver = Nothing
+                ' This checks only that the root element fits the type. The file is not read any
+                ' further when it fails.
+                If (serialiser.CanDeserialize(reader)) Then
+                    Dim ans As Object = DirectCast(serialiser.Deserialize(reader), T)
+                    reader.Close()
+                    Return ans
+                Else
+                    reader.Close()
+                    Return Nothing ' the XML document doesn't look right
+                End If
+            End Using
         End Function
 
         ''' <summary>

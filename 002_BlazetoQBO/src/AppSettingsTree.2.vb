@@ -144,7 +144,7 @@ Partial Public Class AppSettingsTree
             qboCashDropAccountList.Insert(1, qboExcludeCashDropAcct)
         End If
 
-        BlazeCashDropXRefList = New List(Of AppClassHelper.BlazeXref)
+        BlazeCashDropXRefList = If(currentEntity.CashDropXref, New List(Of AppClassHelper.BlazeXref))
 
         ' Must come before any Rows(0) access: with adding allowed, the grid always has the
         ' new-row line at index 0, even with no data.
@@ -207,7 +207,7 @@ Partial Public Class AppSettingsTree
         qboNoAcct.Id = ""
         qboNoAcct.FullyQualifiedName = "<None>"
 
-        BlazeInvAdjustXRefList = New List(Of AppClassHelper.BlazeXref)
+        BlazeInvAdjustXRefList = If(currentEntity.InvAdjustXref, New List(Of AppClassHelper.BlazeXref))
 
         dgvInvAdjustXref.AllowUserToAddRows = True
         dgvInvAdjustXref.AllowUserToDeleteRows = True

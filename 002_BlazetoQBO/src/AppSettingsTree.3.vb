@@ -40,7 +40,7 @@ Partial Public Class AppSettingsTree
                 ResetQBFilesListbox()
                 ' initializing is True only while the selection is being set in code here.
                 initializing = True
-                If lbQBFileInfoLastIndex > 0 Then
+                If lbQBFileInfoLastIndex >= 0 Then
                     lbQBFiles.SelectedIndex = lbQBFileInfoLastIndex
                 Else
                     lbQBFiles.SelectedIndex = -1
@@ -437,20 +437,20 @@ Partial Public Class AppSettingsTree
             Try
                 dialog.ShowNewFolderButton = True
                 Dim result = dialog.ShowDialog
-                ' Cancelling clears txtSharedFolder rather than keeping the previous path.
+                ' Cancelling keeps the path already in txtSharedFolder.
                 If result = Windows.Forms.DialogResult.OK Then
                     defaultSharedFolderPath = dialog.SelectedPath
                 Else
-                    defaultSharedFolderPath = ""
+                    defaultSharedFolderPath = txtSharedFolder.Text
                 End If
 
                 txtSharedFolder.Text = defaultSharedFolderPath
             Catch AVex As AccessViolationException
-                ' The rethrown exception's message is the stack trace, so the outer message box
-                ' shows the stack trace, not the original message.
-                Throw New Exception(AVex.StackTrace.ToString)
+                ' The rethrown exception carries the original message, which the outer message
+                ' box shows.
+                Throw New Exception(AVex.Message)
             Catch ex As Exception
-                Throw New Exception(ex.StackTrace.ToString)
+                Throw New Exception(ex.Message)
             End Try
         Catch ex As Exception
             MessageBox.Show("Error browsing for Shared Folder:" & vbLf & vbLf & ex.Message, "Browse Directory Error", MessageBoxButtons.OK)

@@ -68,6 +68,7 @@ Partial Public Class AppSettingsTree
 		dtBillLastProcessed.Value = dtBillLastProcessed.MinDate
 		dtBillCreditLastProcessed.Value = dtBillCreditLastProcessed.MinDate
 		dtDropLastProcessed.Value = dtDropLastProcessed.MinDate
+		dtInvAdjustProcessed.Value = dtInvAdjustProcessed.MinDate
 		cbAlwaysUsePONo.Checked = False
 		btnEntityAddUpdate.Text = "Add"
 		btnEntityClear.Text = "Clear"
@@ -266,11 +267,9 @@ Partial Public Class AppSettingsTree
             For Each row As DataGridViewRow In dgvDropXref.Rows
                 If Not row.IsNewRow Then
                     rx = New BlazeXref
-                    ' Value.ToString throws NullReferenceException on an empty cell, so every
-                    ' saved row needs both cells filled. The placeholder new row is skipped for
-                    ' that reason.
-                    rx.BlazeValue = row.Cells(BlazeCashDropToFromIdx).Value.ToString.Trim
-                    rx.QBListID = row.Cells(qbCashDropAcctIdx).Value.ToString
+                    ' An empty cell is saved as "". The placeholder new row is skipped.
+                    rx.BlazeValue = Convert.ToString(row.Cells(BlazeCashDropToFromIdx).Value).Trim
+                    rx.QBListID = Convert.ToString(row.Cells(qbCashDropAcctIdx).Value)
                     newXref.Add(rx)
                 End If
             Next
@@ -285,8 +284,8 @@ Partial Public Class AppSettingsTree
             For Each row As DataGridViewRow In dgvInvAdjustXref.Rows
                 If Not row.IsNewRow Then
                     rx = New BlazeXref
-                    rx.BlazeValue = row.Cells(BlazeInvAdjustReasonIdx).Value.ToString.Trim
-                    rx.QBListID = row.Cells(qbInvAdjustReasonAcctIdx).Value.ToString
+                    rx.BlazeValue = Convert.ToString(row.Cells(BlazeInvAdjustReasonIdx).Value).Trim
+                    rx.QBListID = Convert.ToString(row.Cells(qbInvAdjustReasonAcctIdx).Value)
                     newXref.Add(rx)
                 End If
             Next

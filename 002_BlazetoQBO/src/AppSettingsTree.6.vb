@@ -306,7 +306,7 @@ Partial Public Class AppSettingsTree
         currentEntity.QBORealmID = Me.cmbEntityQBFile.SelectedValue
 
         'Disconnect from previous file
-        If Not Me.currentEntity.QBORealmID.Equals(AppMethodHelper.ActiveQBORealmID) Then
+        If Not String.Equals(Me.currentEntity.QBORealmID, AppMethodHelper.ActiveQBORealmID) Then
             ' Each Refresh repaints the label straight away. No message loop runs between the two
             ' texts, so without it the first text would never appear.
             If Not String.IsNullOrEmpty(AppMethodHelper.ActiveQBORealmID) Then

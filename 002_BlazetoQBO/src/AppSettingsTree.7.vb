@@ -227,6 +227,8 @@ Partial Public Class AppSettingsTree
         currentQBFileInfo.QBCompanyname = txtQBCompanyName.Text
         currentQBFileInfo.QBPathOrRealm = txtQBPathOrRealm.Text
         currentQBFileInfo.QBVersion = txtQBVersion.Text
+        currentQBFileInfo.ReportingUser = txtQBReportUser.Text
+        currentQBFileInfo.ReportingPassword = txtQBReportPassword.Text
         currentQBFileInfo.AuthTicket = TxtAuthTicket.Text
         currentQBFileInfo.RefreshToken = TxtRefreshToken.Text
         ' Active is stored as the inverse of the Inactive check box.
@@ -352,6 +354,7 @@ Partial Public Class AppSettingsTree
         Dim map As New PaymentItemMap
         map.LoadSettings(Me)
         map.ShowDialog()
+        map.Dispose()
         lnkMapPayments.LinkVisited = True
 
     End Sub
@@ -360,6 +363,7 @@ Partial Public Class AppSettingsTree
         Dim map As New TaxItemMap
         map.LoadSettings(Me)
         map.ShowDialog()
+        map.Dispose()
         lnkMapTaxes.LinkVisited = True
 
     End Sub
@@ -454,7 +458,7 @@ Partial Public Class AppSettingsTree
         If Not initializing Then
             currentEntity.GroupMedicalThirdPartyBy = CStr(cmbGroupMedicalThirdParty.SelectedItem)
             ' Only the "Standalone" grouping shows the third-party suffix. Any other choice hides
-            ' it and empties its text box.
+            ' it and empties its text box and the entity's suffix.
             If (cmbGroupMedicalThirdParty.SelectedItem = "Standalone") Then
                 lblthirdPartyUseSuffix.Visible = True
                 txtThirdPartyUseSuffix.Visible = True
@@ -462,6 +466,7 @@ Partial Public Class AppSettingsTree
                 lblthirdPartyUseSuffix.Visible = False
                 txtThirdPartyUseSuffix.Visible = False
                 txtThirdPartyUseSuffix.Text = ""
+                currentEntity.ThirdpartyUseSuffix = ""
             End If
         End If
     End Sub
@@ -492,8 +497,9 @@ Partial Public Class AppSettingsTree
             e.DrawBackground()
 
             ' Draw the text for the item.
-            Dim brush As SolidBrush = New SolidBrush(e.ForeColor)
-            e.Graphics.DrawString(itemtext, e.Font, brush, e.Bounds)
+            Using brush As SolidBrush = New SolidBrush(e.ForeColor)
+                e.Graphics.DrawString(itemtext, e.Font, brush, e.Bounds)
+            End Using
 
             ToolTip1.Show(itemtext, Box, 2000)
         End If
@@ -525,6 +531,7 @@ Partial Public Class AppSettingsTree
         Dim map As New ProductItemMap
         map.LoadSettings(Me)
         map.ShowDialog()
+        map.Dispose()
         lnkMapProducts.LinkVisited = True
     End Sub
 
@@ -561,6 +568,7 @@ Partial Public Class AppSettingsTree
         Dim map As New InvAssetAcctMap
         map.LoadSettings(Me)
         map.ShowDialog()
+        map.Dispose()
         LnkMapInvAssetAccts.LinkVisited = True
     End Sub
 

@@ -112,12 +112,13 @@ Partial Public Class AppSettingsTree
                 Try
                     If Not String.IsNullOrEmpty(_authTicketInfo.realmId) Then
                         Dim query As String = "SELECT * FROM Class WHERE Active = true"
-                        ' If this query throws, qboClassList keeps its previous contents, and the
-                        ' Count test below assumes it is not Nothing.
+                        ' If this query throws, qboClassList is emptied, so no class of another
+                        ' company stays on offer.
                         Me.qboClassList = qboHelper.GetList(Of Intuit.Ipp.Data.Class)(query, _authTicketInfo, "Class")
                     End If
                 Catch ex As Exception
                     MessageBox.Show("There was an error accessing QuickBooks Online " + ControlChars.Lf + ControlChars.Lf + ex.Message, "File Selection", MessageBoxButtons.OK)
+                    Me.qboClassList = New List(Of Intuit.Ipp.Data.Class)
                 End Try
 
                 ' More than one class: sort by name and add "<Not Selected>" at index 0. None: add
@@ -175,6 +176,7 @@ Partial Public Class AppSettingsTree
                     End If
                 Catch ex As Exception
                     MessageBox.Show("There was an error accessing QuickBooks Online " + ControlChars.Lf + ControlChars.Lf + ex.Message, "File Selection", MessageBoxButtons.OK)
+                    Me.qboDepartmentList = New List(Of Intuit.Ipp.Data.Department)
                 End Try
 
                 If Me.qboDepartmentList.Count > 1 Then
@@ -210,6 +212,7 @@ Partial Public Class AppSettingsTree
                     End If
                 Catch ex As Exception
                     MessageBox.Show("There was an error accessing QuickBooks Online " + ControlChars.Lf + ControlChars.Lf + ex.Message, "File Selection", MessageBoxButtons.OK)
+                    Me.qboCustomerList = New List(Of Intuit.Ipp.Data.Customer)
                 End Try
 
                 ' Unlike classes and departments, zero customers also get "<Not Selected>" rather
@@ -247,6 +250,7 @@ Partial Public Class AppSettingsTree
                     End If
                 Catch ex As Exception
                     MessageBox.Show("There was an error accessing QuickBooks Online " + ControlChars.Lf + ControlChars.Lf + ex.Message, "File Selection", MessageBoxButtons.OK)
+                    Me.qboAllServiceItemList = New List(Of Intuit.Ipp.Data.Item)
                 End Try
 
                 ''QB Account list
@@ -279,6 +283,7 @@ Partial Public Class AppSettingsTree
                     End If
                 Catch ex As Exception
                     MessageBox.Show("There was an error accessing QuickBooks Online " + ControlChars.Lf + ControlChars.Lf + ex.Message, "File Selection", MessageBoxButtons.OK)
+                    Me.qboPaymentMethodList = New List(Of Intuit.Ipp.Data.PaymentMethod)
                 End Try
 
                 ' The refund and payment offset lists keep query order and get no placeholder.
@@ -446,14 +451,13 @@ Partial Public Class AppSettingsTree
 
                     blankItemList.FullyQualifiedName = "<Not Selected>"
                     Me.qboDiscountItemList.Insert(0, blankItemList)
-                Else
-                    If Me.cbShowDiscount.Checked = True And Me.qboDiscountItemList.Count = 0 Then
-                        Me.cbShowDiscount.Checked = False
-                        Me.lblDiscountItem.Visible = Me.cbShowDiscount.Checked
-                        Me.cmbDiscountItem.Visible = Me.cbShowDiscount.Checked
+                End If
+                If Me.cbShowDiscount.Checked = True And Me.qboAllServiceItemList.Count = 0 Then
+                    Me.cbShowDiscount.Checked = False
+                    Me.lblDiscountItem.Visible = Me.cbShowDiscount.Checked
+                    Me.cmbDiscountItem.Visible = Me.cbShowDiscount.Checked
 
 
-                    End If
                 End If
 
                 Me.initializing = True
@@ -484,12 +488,11 @@ Partial Public Class AppSettingsTree
                     blankItemList.FullyQualifiedName = "<Not Selected>"
                     Me.qboReturnItemList.Insert(0, blankItemList)
 
-                Else
-                    If Me.cbShowReturn.Checked = True And Me.qboReturnItemList.Count = 0 Then
-                        Me.cbShowReturn.Checked = False
-                        Me.lblReturnItem.Visible = Me.cbShowReturn.Checked
-                        Me.cmbReturnItem.Visible = Me.cbShowReturn.Checked
-                    End If
+                End If
+                If Me.cbShowReturn.Checked = True And Me.qboAllServiceItemList.Count = 0 Then
+                    Me.cbShowReturn.Checked = False
+                    Me.lblReturnItem.Visible = Me.cbShowReturn.Checked
+                    Me.cmbReturnItem.Visible = Me.cbShowReturn.Checked
                 End If
 
                 Me.initializing = True
@@ -519,13 +522,12 @@ Partial Public Class AppSettingsTree
                     blankItemList.FullyQualifiedName = "<Not Selected>"
                     Me.qboRoundUpItemList.Insert(0, blankItemList)
 
-                Else
-                    If Me.cbRoundUp.Checked = True And Me.qboRoundUpItemList.Count = 0 Then
-                        Me.cbRoundUp.Checked = False
-                        Me.lblRoundUpItem.Visible = Me.cbRoundUp.Checked
-                        Me.cmbRoundUpItem.Visible = Me.cbRoundUp.Checked
+                End If
+                If Me.cbRoundUp.Checked = True And Me.qboAllServiceItemList.Count = 0 Then
+                    Me.cbRoundUp.Checked = False
+                    Me.lblRoundUpItem.Visible = Me.cbRoundUp.Checked
+                    Me.cmbRoundUpItem.Visible = Me.cbRoundUp.Checked
 
-                    End If
                 End If
 
                 Me.initializing = True

@@ -208,7 +208,7 @@ Partial Public Class AppSettingsTree
                         'Closing the QB File
                         If Not String.IsNullOrEmpty(ActiveQBORealmID) Then
                             lblQBFileStatus.ForeColor = Color.Red
-                            lblQBFileStatus.Text = "Closing Connection to " & txtEntityName.Text
+                            lblQBFileStatus.Text = "Closing Connection to " & currentEntity.EntityName
                             lblQBFileStatus.Refresh()
 
                             ActiveQBORealmID = ""
@@ -220,7 +220,7 @@ Partial Public Class AppSettingsTree
                     myAuthTick = New AuthTicketInfo
                     ' The realm comes from the combo selection made above, not straight from the
                     ' entity record.
-                    myAuthTick.realmId = cmbEntityQBFile.SelectedItem.QBPathOrRealm
+                    myAuthTick.realmId = cmbEntityQBFile.SelectedValue
 
                     Dim myQBFiles = From x In appSettings.QBFileInfoList
                                     Where x.QBPathOrRealm = myAuthTick.realmId

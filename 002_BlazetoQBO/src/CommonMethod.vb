@@ -560,8 +560,9 @@ Public Module CommonMethod
                 ' must not occur in real data.
                 leftString = Replace(leftString, replaceDelim, primaryDelim)
             End If
-            ' Removes the field plus the one delimiter character after it.
-            fullString = fullString.Substring(leftString.Length + 1)
+            ' Removes the field plus the one delimiter character after it; a last field with no
+            ' delimiter after it leaves nothing.
+            fullString = If(leftString.Length < fullString.Length, fullString.Substring(leftString.Length + 1), "")
         End If
 
         Return leftString
@@ -606,22 +607,24 @@ Public Module CommonMethod
         Dim serializer As XmlSerializer = New XmlSerializer(GetType(T))
         ' FileMode.Open throws FileNotFoundException for a missing file rather than returning
         ' Nothing.
-        Dim stream As FileStream = New FileStream(xml, FileMode.Open)
-        Dim reader = New XmlTextReader(stream)
-        ' A DTD in the file raises XmlException instead of being processed.
-        reader.DtdProcessing = DtdProcessing.Prohibit
-        ' CanDeserialize checks only that the root element matches T. Errors below the root still
-        ' surface as exceptions from Deserialize.
-        If serializer.CanDeserialize(reader) Then
-            Dim obj As T = CType(serializer.Deserialize(reader), T)
-            reader.Close()
-            Return obj
-        Else
-            reader.Close()
-            ' For a reference type this is a null reference. For a value type T it is that type's
-            ' default.
-            Return Nothing
-        End If
+        ' The file is closed however the read ends, a malformed file included.
+        Using stream As FileStream = New FileStream(xml, FileMode.Open)
+            Dim reader = New XmlTextReader(stream)
+            ' A DTD in the file raises XmlException instead of being processed.
+            reader.DtdProcessing = DtdProcessing.Prohibit
+            ' CanDeserialize checks only that the root element matches T. Errors below the root still
+            ' surface as exceptions from Deserialize.
+            If serializer.CanDeserialize(reader) Then
+                Dim obj As T = CType(serializer.Deserialize(reader), T)
+                reader.Close()
+                Return obj
+            Else
+                reader.Close()
+                ' For a reference type this is a null reference. For a value type T it is that type's
+                ' default.
+                Return Nothing
+            End If
+        End Using
     End Function
 
     ''' <summary>

@@ -72,9 +72,9 @@ Public Class DeleteTransactions
             cbCashMovement.Checked = False
             cbInvAdjust.Checked = False
 
-            ' btnProcess starts enabled with no boxes checked. cbSales_CheckedChanged changes it
-            ' only after a box is toggled.
-            btnProcess.Enabled = True
+            ' btnProcess starts disabled with no boxes checked. cbSales_CheckedChanged enables it
+            ' once a box is checked.
+            btnProcess.Enabled = False
             initializing = False
 
         Catch senderEx As Exception
@@ -107,8 +107,8 @@ Public Class DeleteTransactions
         cmbSelectLocation.SelectedIndex = 0
 
         '== Set the single Blaze Entity
-        If BlazeEntityList.Count = 1 Then
-            Dim selectedEntity = DirectCast(cmbSelectLocation.SelectedItem, BlazeEntity)
+        If BlazeEntityList.Count = 2 Then
+            Dim selectedEntity = BlazeEntityList(1)
 
             Dim thisQBFileList = appSettings.QBFileInfoList.Where(Function(x) x.QBPathOrRealm = selectedEntity.QBORealmID)
             If thisQBFileList.Count = 1 Then
@@ -324,8 +324,11 @@ Public Class DeleteTransactions
                         Not String.IsNullOrEmpty(ex.InnerException.Message) Then
                     strMessage += Chr(10) + Chr(10) + "Inner Exception: " + ex.InnerException.Message
                 End If
+                LogEntry(logFile, strMessage, False)
+                MessageBox.Show(strMessage, "Exception Error", MessageBoxButtons.OK)
 
                 QBORealmID = ""
+                _authTicketInfo.realmId = ""
             End Try
 
         Else
@@ -558,11 +561,19 @@ Public Class DeleteTransactions
                             Try
                                 If Not String.IsNullOrEmpty(Main._authTicketInfo.realmId) Then
                                     ' Every credit memo for the location's customer on the
-                                    ' invoice's date is deleted, with no link or class check
-                                    ' against the invoice. When several invoices share a date, the
-                                    ' same query runs again for each one.
+                                    ' invoice's date is deleted, with no link check against the
+                                    ' invoice. With class tracking, only memos with the location's
+                                    ' class count, as for invoices. When several invoices share a
+                                    ' date, the same query runs again for each one.
                                     qboQuery = "SELECT * FROM CreditMemo WHERE CustomerRef = '" + cmbSelectLocation.SelectedItem.QBReceiptCustomerItemID + "' AND TxnDate = '" + thisInvoice.TxnDate.ToString("yyyy-MM-dd") + "'"
                                     CreditMemosToDelete = Main._qBOnlineHelper.GetList(Of CreditMemo)(qboQuery, Main._authTicketInfo, "")
+                                    If classTrackingEnabled Then
+                                        CreditMemosToDelete.RemoveAll(Function(memo) Not If(classTrackingPerTxn,
+                                            memo.ClassRef IsNot Nothing AndAlso memo.ClassRef.Value = classID,
+                                            memo.Line.Any(Function(memoLine) memoLine.DetailType = LineDetailTypeEnum.SalesItemLineDetail AndAlso
+                                                CType(memoLine.AnyIntuitObject, SalesItemLineDetail).ClassRef IsNot Nothing AndAlso
+                                                CType(memoLine.AnyIntuitObject, SalesItemLineDetail).ClassRef.Value = classID)))
+                                    End If
 
                                     If CreditMemosToDelete.Count > 0 Then
                                         For Each thisCreditMemo In CreditMemosToDelete
@@ -640,7 +651,8 @@ Public Class DeleteTransactions
                 End If
             End If
         Catch ex As Exception
-            Dim strTEMP = ex
+            LogEntry(logFile, "Exception error deleting Invoices: " + ex.Message, False)
+            MessageBox.Show("Exception error deleting Invoices" + Chr(10) + Chr(10) + ex.Message, "Exception Error", MessageBoxButtons.OK)
         End Try
     End Sub
 
@@ -748,7 +760,8 @@ Public Class DeleteTransactions
             End If
 
         Catch ex As Exception
-            Dim strTEMP = ex
+            LogEntry(logFile, "Exception error deleting the " + txnType + " Journal Entries: " + ex.Message, False)
+            MessageBox.Show("Exception error deleting the " + txnType + " Journal Entries" + Chr(10) + Chr(10) + ex.Message, "Exception Error", MessageBoxButtons.OK)
         End Try
     End Sub
 

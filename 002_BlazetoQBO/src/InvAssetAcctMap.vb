@@ -93,13 +93,13 @@ Public Class InvAssetAcctMap
         accountNotSelected.FullyQualifiedName = "<Not Selected>"
 
         ' Sorting happens before the insert so the placeholder stays at index 0. A list with
-        ' exactly one entry is neither sorted nor given a placeholder.
-        If parentAppSettings.qboNonInventoryItemList.Count <> 1 Then
+        ' exactly one entry, or that already has the placeholder, is neither sorted nor given one.
+        If parentAppSettings.qboNonInventoryItemList.Count <> 1 AndAlso Not parentAppSettings.qboNonInventoryItemList.Exists(Function(x) x.Id = "") Then
             parentAppSettings.qboNonInventoryItemList.Sort(Function(x, y) x.FullyQualifiedName.CompareTo(y.FullyQualifiedName))
             parentAppSettings.qboNonInventoryItemList.Insert(0, itemNotSelected)
         End If
 
-        If parentAppSettings.qboInvAssetAccountList.Count <> 1 Then
+        If parentAppSettings.qboInvAssetAccountList.Count <> 1 AndAlso Not parentAppSettings.qboInvAssetAccountList.Exists(Function(x) x.Id = "") Then
             parentAppSettings.qboInvAssetAccountList.Sort(Function(x, y) x.FullyQualifiedName.CompareTo(y.FullyQualifiedName))
             parentAppSettings.qboInvAssetAccountList.Insert(0, accountNotSelected)
         End If
@@ -177,7 +177,7 @@ Public Class InvAssetAcctMap
 
     End Sub
 
-    Private Sub dgvInvAssetMap_EditingControlShowing(sender As Object, e As DataGridViewEditingControlShowingEventArgs) Handles dgvInvAssetMap.EditingControlShowing
+    Private Sub dgvInvAssetMap_EditingControlShowing(sender As Object, e As DataGridViewEditingControlShowingEventArgs)
 
         If TypeOf e.Control Is ComboBox Then
 
@@ -191,8 +191,11 @@ Public Class InvAssetAcctMap
             ' shown.
             cmbo.DrawMode = DrawMode.OwnerDrawFixed
 
+            ' The grid reuses its editing combo, so the handlers are removed before they are added.
+            RemoveHandler cmbo.DrawItem, AddressOf Cb_DrawItem
             AddHandler cmbo.DrawItem, AddressOf Cb_DrawItem
 
+            RemoveHandler cmbo.DropDownClosed, AddressOf Cb_DropDownClosed
             AddHandler cmbo.DropDownClosed, AddressOf Cb_DropDownClosed
 
         End If
@@ -337,8 +340,8 @@ Public Class InvAssetAcctMap
 
                 Dim prodXref As New AppClassHelper.InvAssetProductXref
 
-                prodXref.BlazeValue = prodRow.Cells(BlazeProductIdx).Value.ToString.Trim
-                prodXref.QbInventoryAssetListID = prodRow.Cells(qbInventoryAssetIdx).Value.ToString
+                prodXref.BlazeValue = Convert.ToString(prodRow.Cells(BlazeProductIdx).Value).Trim
+                prodXref.QbInventoryAssetListID = Convert.ToString(prodRow.Cells(qbInventoryAssetIdx).Value)
 
                 ProductXrefs.Add(prodXref)
             End If

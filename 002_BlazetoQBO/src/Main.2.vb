@@ -4,19 +4,19 @@ Partial Public Class Main
     Private Async Function AutoProcess() As Task
         Dim LogDate As String = ""
         If AppMethodHelper.appSettings.BlazeEntitySettings.Count > 0 Then
-            ' The Try wraps the whole loop, so an exception in one entity skips every entity after
-            ' it.
-            Try
-                For Each entity As AppClassHelper.BlazeEntity In AppMethodHelper.appSettings.BlazeEntitySettings
+            ' The Try is inside the loop, so an exception in one entity is logged and the entities
+            ' after it are still processed.
+            For Each entity As AppClassHelper.BlazeEntity In AppMethodHelper.appSettings.BlazeEntitySettings
+                Try
                     CommonMethod.LogEntry(AppMethodHelper.logFile, "Begin Processing Entity " & entity.EntityName, False)
                     Await ConnectQBO(entity)
                     ProcessReceipts(entity)
                     ProcessBills(entity)
                     CommonMethod.LogEntry(AppMethodHelper.logFile, "End Processing Entity " & entity.EntityName, False)
-                Next
-            Catch ex As Exception
-                CommonMethod.LogEntry(AppMethodHelper.logFile, "Error Processing Endities " & ex.ToString, True)
-            End Try
+                Catch ex As Exception
+                    CommonMethod.LogEntry(AppMethodHelper.logFile, "Error Processing Endities " & ex.ToString, True)
+                End Try
+            Next
         Else
             CommonMethod.LogEntry(AppMethodHelper.logFile, "No Enties setup ", False)
         End If

@@ -385,13 +385,13 @@ Partial Public Class Main
 
                                     colInvoice = _qBOnlineHelper.GetList(Of Intuit.Ipp.Data.Invoice)(queryClass, _authTicketInfo, "")
 
-                                    If colInvoice.Count > 0 Then
+                                    If colInvoice IsNot Nothing AndAlso colInvoice.Count > 0 Then
                                         'invoice already exists
                                         If classTrackingEnabled = True Then
                                             For Each existingInvoice As Intuit.Ipp.Data.Invoice In colInvoice
 
                                                 If classTrackingPerTxn Then
-                                                    If existingInvoice.ClassRef.Value = localItemClassID Then
+                                                    If existingInvoice.ClassRef IsNot Nothing AndAlso existingInvoice.ClassRef.Value = localItemClassID Then
 
                                                         foundClassInvoice = True
 
@@ -400,7 +400,7 @@ Partial Public Class Main
                                                 Else
                                                     For Each lineItem As Intuit.Ipp.Data.Line In existingInvoice.Line
                                                         If lineItem.DetailType = Intuit.Ipp.Data.LineDetailTypeEnum.SalesItemLineDetail Then
-                                                            If CType(lineItem.AnyIntuitObject, Intuit.Ipp.Data.SalesItemLineDetail).ClassRef.Value = localItemClassID Then
+                                                            If CType(lineItem.AnyIntuitObject, Intuit.Ipp.Data.SalesItemLineDetail).ClassRef IsNot Nothing AndAlso CType(lineItem.AnyIntuitObject, Intuit.Ipp.Data.SalesItemLineDetail).ClassRef.Value = localItemClassID Then
                                                                 foundClassInvoice = True
                                                                 Exit For
                                                             End If
@@ -415,7 +415,10 @@ Partial Public Class Main
                                     End If
                                 End If
                             Catch exIN As Exception
-                                ' do nothing with this. Error could be from QBO not returning a list if there are no transactions for the date.
+                                ' A failed lookup cannot tell whether the day is posted, so the day
+                                ' fails rather than risk a second invoice.
+                                invoiceCreated = False
+                                Throw
                             End Try
 
                             ' Only days with no matching invoice are built. With class tracking
@@ -552,23 +555,23 @@ Partial Public Class Main
                                                         ' Party total.
                                                         If trans.transType = "Refund" Then
                                                             If (productCategoryName = "Discount") Then
-                                                                discountTotal = Convert.ToSingle(discountTotal) - (trans.cart.totalDiscount - trans.cart.deliveryDiscount + trans.cart.afterTaxDiscount)
+                                                                discountTotal = discountTotal - (trans.cart.totalDiscount - trans.cart.deliveryDiscount + trans.cart.afterTaxDiscount)
                                                             ElseIf (productCategoryName = "Discount Adult Use") Then
-                                                                discountAdultTotal = Convert.ToSingle(discountAdultTotal) - (trans.cart.totalDiscount - trans.cart.deliveryDiscount + trans.cart.afterTaxDiscount)
+                                                                discountAdultTotal = discountAdultTotal - (trans.cart.totalDiscount - trans.cart.deliveryDiscount + trans.cart.afterTaxDiscount)
                                                             ElseIf (productCategoryName = "Discount Medical Use") Then
-                                                                discountMedicalTotal = Convert.ToSingle(discountMedicalTotal) - (trans.cart.totalDiscount - trans.cart.deliveryDiscount + trans.cart.afterTaxDiscount)
+                                                                discountMedicalTotal = discountMedicalTotal - (trans.cart.totalDiscount - trans.cart.deliveryDiscount + trans.cart.afterTaxDiscount)
                                                             Else
-                                                                discountMed3rdTotal = Convert.ToSingle(discountMed3rdTotal) - (trans.cart.totalDiscount - trans.cart.deliveryDiscount + trans.cart.afterTaxDiscount)
+                                                                discountMed3rdTotal = discountMed3rdTotal - (trans.cart.totalDiscount - trans.cart.deliveryDiscount + trans.cart.afterTaxDiscount)
                                                             End If
                                                         Else
                                                             If (productCategoryName = "Discount") Then
-                                                                discountTotal = Convert.ToSingle(discountTotal) + (trans.cart.totalDiscount - trans.cart.deliveryDiscount + trans.cart.afterTaxDiscount)
+                                                                discountTotal = discountTotal + (trans.cart.totalDiscount - trans.cart.deliveryDiscount + trans.cart.afterTaxDiscount)
                                                             ElseIf (productCategoryName = "Discount Adult Use") Then
-                                                                discountAdultTotal = Convert.ToSingle(discountAdultTotal) + (trans.cart.totalDiscount - trans.cart.deliveryDiscount + trans.cart.afterTaxDiscount)
+                                                                discountAdultTotal = discountAdultTotal + (trans.cart.totalDiscount - trans.cart.deliveryDiscount + trans.cart.afterTaxDiscount)
                                                             ElseIf (productCategoryName = "Discount Medical Use") Then
-                                                                discountMedicalTotal = Convert.ToSingle(discountMedicalTotal) + (trans.cart.totalDiscount - trans.cart.deliveryDiscount + trans.cart.afterTaxDiscount)
+                                                                discountMedicalTotal = discountMedicalTotal + (trans.cart.totalDiscount - trans.cart.deliveryDiscount + trans.cart.afterTaxDiscount)
                                                             Else
-                                                                discountMed3rdTotal = Convert.ToSingle(discountMed3rdTotal) + (trans.cart.totalDiscount - trans.cart.deliveryDiscount + trans.cart.afterTaxDiscount)
+                                                                discountMed3rdTotal = discountMed3rdTotal + (trans.cart.totalDiscount - trans.cart.deliveryDiscount + trans.cart.afterTaxDiscount)
                                                             End If
                                                         End If
                                                     End If
@@ -584,23 +587,23 @@ Partial Public Class Main
                                                         ' discount line then cancel. For example, fee 0 and
                                                         ' discount 4 post +4 as a fee and -4 as a discount.
                                                         If trans.cart.deliveryFee = 0 And trans.cart.deliveryDiscount <> 0 Then
-                                                            deliveryFeeTotal = Convert.ToSingle(deliveryFeeTotal) - trans.cart.deliveryDiscount
-                                                            deliveryDiscountTotal = Convert.ToSingle(deliveryDiscountTotal) - trans.cart.deliveryDiscount
-                                                            adjustmentTotal = Convert.ToSingle(adjustmentTotal) - trans.cart.adjustmentAmount
+                                                            deliveryFeeTotal = deliveryFeeTotal - trans.cart.deliveryDiscount
+                                                            deliveryDiscountTotal = deliveryDiscountTotal - trans.cart.deliveryDiscount
+                                                            adjustmentTotal = adjustmentTotal - trans.cart.adjustmentAmount
                                                         Else
-                                                            deliveryFeeTotal = Convert.ToSingle(deliveryFeeTotal) - trans.cart.deliveryFee
-                                                            deliveryDiscountTotal = Convert.ToSingle(deliveryDiscountTotal) - trans.cart.deliveryDiscount
-                                                            adjustmentTotal = Convert.ToSingle(adjustmentTotal) - trans.cart.adjustmentAmount
+                                                            deliveryFeeTotal = deliveryFeeTotal - trans.cart.deliveryFee
+                                                            deliveryDiscountTotal = deliveryDiscountTotal - trans.cart.deliveryDiscount
+                                                            adjustmentTotal = adjustmentTotal - trans.cart.adjustmentAmount
                                                         End If
                                                     Else
                                                         If trans.cart.deliveryFee = 0 And trans.cart.deliveryDiscount <> 0 Then
-                                                            deliveryFeeTotal = Convert.ToSingle(deliveryFeeTotal) + (trans.cart.deliveryDiscount)
-                                                            deliveryDiscountTotal = Convert.ToSingle(deliveryDiscountTotal) + trans.cart.deliveryDiscount
-                                                            adjustmentTotal = Convert.ToSingle(adjustmentTotal) + trans.cart.adjustmentAmount
+                                                            deliveryFeeTotal = deliveryFeeTotal + (trans.cart.deliveryDiscount)
+                                                            deliveryDiscountTotal = deliveryDiscountTotal + trans.cart.deliveryDiscount
+                                                            adjustmentTotal = adjustmentTotal + trans.cart.adjustmentAmount
                                                         Else
-                                                            deliveryFeeTotal = Convert.ToSingle(deliveryFeeTotal) + (trans.cart.deliveryFee)
-                                                            deliveryDiscountTotal = Convert.ToSingle(deliveryDiscountTotal) + trans.cart.deliveryDiscount
-                                                            adjustmentTotal = Convert.ToSingle(adjustmentTotal) + trans.cart.adjustmentAmount
+                                                            deliveryFeeTotal = deliveryFeeTotal + (trans.cart.deliveryFee)
+                                                            deliveryDiscountTotal = deliveryDiscountTotal + trans.cart.deliveryDiscount
+                                                            adjustmentTotal = adjustmentTotal + trans.cart.adjustmentAmount
                                                         End If
                                                     End If
 
@@ -611,7 +614,7 @@ Partial Public Class Main
                                                     ' Change due is summed only for sales. Refund change
                                                     ' is never added here.
                                                     If Not trans.transType = "Refund" Then
-                                                        paymentChangeDue = Convert.ToSingle(paymentChangeDue) + trans.cart.changeDue
+                                                        paymentChangeDue = paymentChangeDue + trans.cart.changeDue
                                                     End If
 
                                                     ' Record sales transaction information
@@ -651,9 +654,9 @@ Partial Public Class Main
                                                         End If
 
                                                         ' Mode 1 leaves createItem as the plain category
-                                                        ' name and customerType empty. Only modes 2 to 4 set
+                                                        ' name and customerType empty. Modes 2 to 7 set
                                                         ' customerType, which later drives the subtotal
-                                                        ' lines.
+                                                        ' lines and, in modes 5 to 7, the class lookup.
                                                         Select Case GroupAdultMedicalByNum
                                                             Case 1
 
@@ -692,22 +695,29 @@ Partial Public Class Main
                                                                     ' QbClass, so one category can hold separate lines
                                                                     ' per consumer type.
                                                                     arqbClassId = lastCustomCode & " " & entity.MedUseSuffix
+                                                                    customerType = "Medical Use"
                                                                 Else
                                                                     arqbClassId = lastCustomCode & " " & entity.AdultUseSuffix
+                                                                    customerType = "Adult Use"
                                                                 End If
                                                             Case 6
                                                                 If trans.cart.consumerType = "AdultUse" Then
                                                                     arqbClassId = lastCustomCode & " " & entity.AdultUseSuffix
+                                                                    customerType = "Adult Use"
                                                                 Else
                                                                     arqbClassId = lastCustomCode & " " & entity.MedUseSuffix
+                                                                    customerType = "Medical Use"
                                                                 End If
                                                             Case 7
                                                                 If trans.cart.consumerType = "MedicinalState" Then
                                                                     arqbClassId = lastCustomCode & " " & entity.MedUseSuffix
+                                                                    customerType = "Medical Use"
                                                                 ElseIf trans.cart.consumerType = "AdultUse" Then
                                                                     arqbClassId = lastCustomCode & " " & entity.AdultUseSuffix
+                                                                    customerType = "Adult Use"
                                                                 Else
                                                                     arqbClassId = lastCustomCode & " " & entity.ThirdpartyUseSuffix
+                                                                    customerType = "Med 3Rd Party"
                                                                 End If
                                                         End Select
 
@@ -803,12 +813,12 @@ Partial Public Class Main
                                                             Total_Tax = CDec(blazeItem.taxResult.totalCityPreTax + blazeItem.taxResult.totalCountyPreTax + blazeItem.taxResult.totalFedPreTax + blazeItem.taxResult.totalStatePreTax + blazeItem.taxResult.totalNALPreExciseTax + (blazeItem.taxResult.totalALExciseTax - blazeItem.taxResult.totalALPostExciseTax))
                                                             Total_Tax_CalcDiscount = Total_Tax_CalcDiscount + Total_Tax
 
-                                                            totalCityTax = Convert.ToSingle(totalCityTax) + blazeItem.taxResult.totalCityPreTax
-                                                            totalStateTax = Convert.ToSingle(totalStateTax) + blazeItem.taxResult.totalStatePreTax
-                                                            totalFedTax = Convert.ToSingle(totalFedTax) + blazeItem.taxResult.totalFedPreTax
-                                                            totalCountyissTax = Convert.ToSingle(totalCountyissTax) + blazeItem.taxResult.totalCountyPreTax
-                                                            Total_AL_Excise = Convert.ToSingle(Total_AL_Excise) + (blazeItem.taxResult.totalALExciseTax - blazeItem.taxResult.totalALPostExciseTax)
-                                                            totalNALPreExciseTax = Convert.ToSingle(totalNALPreExciseTax) + blazeItem.taxResult.totalNALPreExciseTax
+                                                            totalCityTax = totalCityTax + blazeItem.taxResult.totalCityPreTax
+                                                            totalStateTax = totalStateTax + blazeItem.taxResult.totalStatePreTax
+                                                            totalFedTax = totalFedTax + blazeItem.taxResult.totalFedPreTax
+                                                            totalCountyissTax = totalCountyissTax + blazeItem.taxResult.totalCountyPreTax
+                                                            Total_AL_Excise = Total_AL_Excise + (blazeItem.taxResult.totalALExciseTax - blazeItem.taxResult.totalALPostExciseTax)
+                                                            totalNALPreExciseTax = totalNALPreExciseTax + blazeItem.taxResult.totalNALPreExciseTax
                                                         Else
                                                             ' Without SeparateTax the full price stays on the
                                                             ' sales line, and only the cart tax totals reach the
@@ -930,8 +940,8 @@ Partial Public Class Main
                                                                                 "," & blazeItem.cogs.ToString &
                                                                                 "," & trans.status &
                                                                                 "," & "," &
-                                                                                "," & sales.name &
-                                                                                "," & sales.priceIncludesALExcise.ToString
+                                                                                "," & sales?.name &
+                                                                                "," & sales?.priceIncludesALExcise
                                                             Else
                                                                 detailsString = receiptProcessDate.ToShortDateString &
                                                                                 ", " & entity.EntityName &
@@ -951,8 +961,8 @@ Partial Public Class Main
                                                                                 "," & trans.status &
                                                                                 "," & blazeItem.taxResult.totalALPostExciseTax.ToString &
                                                                                 "," & blazeItem.taxResult.totalALExciseTax.ToString &
-                                                                                "," & sales.name &
-                                                                                "," & sales.priceIncludesALExcise.ToString
+                                                                                "," & sales?.name &
+                                                                                "," & sales?.priceIncludesALExcise
                                                             End If
                                                             CommonMethod.TransactionLogEntry(AppMethodHelper.itemLogFile, logHeader, detailsString)
                                                         End If
@@ -1034,23 +1044,26 @@ Partial Public Class Main
                                                             ' Refunds reduce the total only when returns are not
                                                             ' shown separately.
                                                             If trans.transType = "Refund" And Not bShowReturn Then
-                                                                cardFeeTotal = Convert.ToSingle(cardFeeTotal) - (payment.cardFee + payment.transactionFee)
+                                                                cardFeeTotal = cardFeeTotal - (payment.cardFee + payment.transactionFee)
                                                             Else
-                                                                cardFeeTotal = Convert.ToSingle(cardFeeTotal) + (payment.cardFee + payment.transactionFee)
+                                                                cardFeeTotal = cardFeeTotal + (payment.cardFee + payment.transactionFee)
                                                             End If
 
 
                                                             If trans.transType = "Refund" And Not bShowReturn Then
-                                                                tipTotal = Convert.ToSingle(tipTotal) - payment.tips
+                                                                tipTotal = tipTotal - payment.tips
                                                             Else
-                                                                tipTotal = Convert.ToSingle(tipTotal) + payment.tips
+                                                                tipTotal = tipTotal + payment.tips
                                                             End If
 
                                                             ' For a refund, each payment adds its received
-                                                            ' amount less this transaction's embedded tax. The
-                                                            ' Refund line posts this total negated.
+                                                            ' amount, the first one less this transaction's
+                                                            ' embedded tax. The Refund line posts this total
+                                                            ' negated.
                                                             If trans.transType = "Refund" Then
-                                                                returnTotal = Convert.ToSingle(returnTotal) + (payment.paymentReceived - Convert.ToSingle(Total_Tax_CalcDiscount))
+                                                                returnTotal = returnTotal + (payment.paymentReceived - Convert.ToSingle(Total_Tax_CalcDiscount))
+                                                                ' The embedded tax comes off once per transaction, not once per payment.
+                                                                Total_Tax_CalcDiscount = New Decimal
                                                             End If
 
                                                             If payment.paymentOption = "Credit" Then
@@ -1213,9 +1226,9 @@ Partial Public Class Main
                                                             ' from the cart. The cart's payment type and total
                                                             ' are used, and the subtotal less embedded tax is
                                                             ' added to returnTotal for refunds.
-                                                            returnTotal = Convert.ToSingle(returnTotal) + (trans.cart.subTotal - Convert.ToSingle(Total_Tax_CalcDiscount))
+                                                            returnTotal = returnTotal + (trans.cart.subTotal - Convert.ToSingle(Total_Tax_CalcDiscount))
                                                             If trans.cart.paymentOption = "Cash" Then
-                                                                cashTendered = Convert.ToSingle(cashTendered) + trans.cart.total
+                                                                cashTendered = cashTendered + trans.cart.total
                                                             End If
                                                         End If
                                                         ' This lookup matches on payment type only, ignoring
@@ -1513,7 +1526,7 @@ Partial Public Class Main
                                     ' example, 250 transactions are read at offsets 0, 100 and
                                     ' 200, and the 50-row third page ends the loop. An empty page
                                     ' also ends it.
-                                    If transactionResult.values.Count = 100 Then
+                                    If transactionResult IsNot Nothing AndAlso transactionResult.values.Count = 100 Then
                                         itemcount += 100
                                     Else
                                         continueLoop = False
@@ -1587,7 +1600,7 @@ Partial Public Class Main
                                     For Each item As BlazeAPI.ReceiptData In sortedReceipts
 
                                         ' A subtotal is added only for a non-empty customer type,
-                                        ' which only modes 2 to 4 set. It closes the group just
+                                        ' which modes 2 to 7 set. It closes the group just
                                         ' finished before the running group total restarts.
                                         If Not item.CustomerType = customerType Then
                                             If qbLineList.Count > 0 And Not String.IsNullOrEmpty(customerType) Then
@@ -1809,6 +1822,7 @@ Partial Public Class Main
 
                                     End If
 
+                                    Dim itemsPrompted As Boolean = Not salesReceiptAdded
                                     ' Tips need a mapped tips item, or the invoice is not added.
                                     If Not tipTotal = 0 Then
                                         If ((IsNothing(entity.QbTipsItemID)) Or (entity.QbTipsItemID = "")) Then
@@ -1833,20 +1847,23 @@ Partial Public Class Main
                                     End If
 
                                     ' Reached when an item, a tip mapping or a delivery discount
-                                    ' mapping failed. Answering No marks the day failed and
-                                    ' continues with the next day.
+                                    ' mapping failed. An item failure was prompted for above, so
+                                    ' only the others prompt here. Answering No marks the day
+                                    ' failed and continues with the next day.
                                     If salesReceiptAdded = False Then
                                         ' Do not create a Sales Receipt if one of the items is not found
-                                        LogEntry(logFile, entity.EntityName & " Invoice for " & receiptProcessDate.ToShortDateString, False)
-                                        LogEntry(logFile, "Invoice was not created", False)
-                                        If hideGUI Then
-                                            invoiceCreated = False
-                                        Else
-                                            Dim resultRep As DialogResult = MessageBox.Show("The Invoice was not created. Do you want to abort?", "Invoice Not Created", MessageBoxButtons.YesNo)
-                                            If resultRep = Windows.Forms.DialogResult.Yes Then
-                                                abortProcess = True
-                                            Else
+                                        If Not itemsPrompted Then
+                                            LogEntry(logFile, entity.EntityName & " Invoice for " & receiptProcessDate.ToShortDateString, False)
+                                            LogEntry(logFile, "Invoice was not created", False)
+                                            If hideGUI Then
                                                 invoiceCreated = False
+                                            Else
+                                                Dim resultRep As DialogResult = MessageBox.Show("The Invoice was not created. Do you want to abort?", "Invoice Not Created", MessageBoxButtons.YesNo)
+                                                If resultRep = Windows.Forms.DialogResult.Yes Then
+                                                    abortProcess = True
+                                                Else
+                                                    invoiceCreated = False
+                                                End If
                                             End If
                                         End If
                                     Else
@@ -2076,7 +2093,7 @@ Partial Public Class Main
                                                     ' to a non-zero cents value to be posted. The Else
                                                     ' branch sets IncludeItem False, which keeps the
                                                     ' invoice from being added.
-                                                    If blazeInclude.Include = True And CType(blazeTax.TaxAmount.ToString("F2"), Decimal) <> 0.0 Then
+                                                    If blazeInclude IsNot Nothing AndAlso blazeInclude.Include = True And CType(blazeTax.TaxAmount.ToString("F2"), Decimal) <> 0.0 Then
 
                                                         AddTaxLine(entity.TaxItemXref, entity, blazeTax.TaxType, invoice.TxnDate,
                                                                Math.Round(blazeTax.TaxAmount, 2), receiptTotal, cogsTotal, qbLineList,
@@ -2299,6 +2316,7 @@ Partial Public Class Main
                                                                 ' skips the payments, the COGS journal, the
                                                                 ' last-processed update and the abort check for this
                                                                 ' day.
+                                                                invoiceCreated = False
                                                                 receiptProcessDate = receiptProcessDate.AddDays(1)
                                                                 Continue While
                                                             Else
@@ -2315,12 +2333,17 @@ Partial Public Class Main
                                                                 msg &= vbLf & vbLf & "Inner Exception " & ex.InnerException.Message
                                                             End If
                                                         End If
-                                                        System.Windows.Forms.MessageBox.Show(msg, "File Selection", MessageBoxButtons.OK)
+                                                        If hideGUI Then
+                                                            LogEntry(logFile, msg, True)
+                                                        Else
+                                                            System.Windows.Forms.MessageBox.Show(msg, "File Selection", MessageBoxButtons.OK)
+                                                        End If
                                                         ' Same skip as above, taken when adding the invoice
                                                         ' throws. The date must be advanced here because
                                                         ' Continue While bypasses the increment at the end
                                                         ' of the loop. No payments, credit memos or journal
                                                         ' entry are posted for this day.
+                                                        invoiceCreated = False
                                                         receiptProcessDate = receiptProcessDate.AddDays(1)
                                                         Continue While
                                                     End Try
@@ -2440,13 +2463,16 @@ Partial Public Class Main
                                                                 End If
                                                                 ' Amounts are gathered per account. Each account
                                                                 ' keeps the "From" or "To" label it was first added
-                                                                ' with. For example, two categories sharing accounts
-                                                                ' A and B with 30 and 20 give A 50 From and B 50 To.
+                                                                ' with, and an amount for the other side is netted
+                                                                ' against it. For example, two categories sharing
+                                                                ' accounts A and B with 30 and 20 give A 50 From and
+                                                                ' B 50 To; with 30 and -20 they give A 10 From and B
+                                                                ' 10 To.
                                                                 Dim qbInvListNamea = qbJournalListName.Where(Function(j) j.ItemTypeID = adjustmentFrom)
 
                                                                 If localInventoryAsset <> 0 Then
                                                                     If qbInvListNamea.Count = 1 Then
-                                                                        qbInvListNamea.Single.Amount += Convert.ToDouble(localInventoryAsset)
+                                                                        qbInvListNamea.Single.Amount += If(qbInvListNamea.Single.ItemDescription = "From", 1, -1) * Convert.ToDouble(localInventoryAsset)
                                                                     Else
                                                                         Dim firstJournalAmount As New AppClassHelper.InvoiceItemTypeSummary
                                                                         firstJournalAmount.Amount = Convert.ToDouble(localInventoryAsset)
@@ -2460,7 +2486,7 @@ Partial Public Class Main
 
                                                                 If localInventoryAsset <> 0 Then
                                                                     If qbInvListNameb.Count = 1 Then
-                                                                        qbInvListNameb.Single.Amount += Convert.ToDouble(localInventoryAsset)
+                                                                        qbInvListNameb.Single.Amount += If(qbInvListNameb.Single.ItemDescription = "To", 1, -1) * Convert.ToDouble(localInventoryAsset)
                                                                     Else
                                                                         Dim secondJournalAmount As New AppClassHelper.InvoiceItemTypeSummary
                                                                         secondJournalAmount.Amount = Convert.ToDouble(localInventoryAsset)
@@ -2485,7 +2511,8 @@ Partial Public Class Main
 
                                                                 Dim journalDescription As String = "Invoice " & invoice.DocNumber & " COGS For " & invoice.TxnDate.ToShortDateString
                                                                 ' A positive "From" is a debit and a positive "To"
-                                                                ' is a credit. Negative amounts swap sides. Class
+                                                                ' is a credit. Negative amounts swap sides and post
+                                                                ' their size. Class
                                                                 ' and department come from the entity settings
                                                                 ' worked out above.
                                                                 If journalLineItem.ItemDescription = "To" Then
@@ -2493,7 +2520,7 @@ Partial Public Class Main
                                                                         Dim qbJournalLineItem As Intuit.Ipp.Data.Line = CreateTxnJournalEntryLine(Intuit.Ipp.Data.PostingTypeEnum.Credit, journalLineItem.ItemTypeID, journalLineItem.Amount, classID, departmentID, journalDescription)
                                                                         qbJournalDebitLineList.Add(qbJournalLineItem)
                                                                     Else
-                                                                        Dim qbJournalLineItem As Intuit.Ipp.Data.Line = CreateTxnJournalEntryLine(Intuit.Ipp.Data.PostingTypeEnum.Debit, journalLineItem.ItemTypeID, journalLineItem.Amount, classID, departmentID, journalDescription)
+                                                                        Dim qbJournalLineItem As Intuit.Ipp.Data.Line = CreateTxnJournalEntryLine(Intuit.Ipp.Data.PostingTypeEnum.Debit, journalLineItem.ItemTypeID, Math.Abs(journalLineItem.Amount), classID, departmentID, journalDescription)
                                                                         qbJournalDebitLineList.Add(qbJournalLineItem)
                                                                     End If
                                                                 Else
@@ -2501,7 +2528,7 @@ Partial Public Class Main
                                                                         Dim qbJournalLineItem As Intuit.Ipp.Data.Line = CreateTxnJournalEntryLine(Intuit.Ipp.Data.PostingTypeEnum.Debit, journalLineItem.ItemTypeID, journalLineItem.Amount, classID, departmentID, journalDescription)
                                                                         qbJournalDebitLineList.Add(qbJournalLineItem)
                                                                     Else
-                                                                        Dim qbJournalLineItem As Intuit.Ipp.Data.Line = CreateTxnJournalEntryLine(Intuit.Ipp.Data.PostingTypeEnum.Credit, journalLineItem.ItemTypeID, journalLineItem.Amount, classID, departmentID, journalDescription)
+                                                                        Dim qbJournalLineItem As Intuit.Ipp.Data.Line = CreateTxnJournalEntryLine(Intuit.Ipp.Data.PostingTypeEnum.Credit, journalLineItem.ItemTypeID, Math.Abs(journalLineItem.Amount), classID, departmentID, journalDescription)
                                                                         qbJournalDebitLineList.Add(qbJournalLineItem)
                                                                     End If
                                                                 End If

@@ -383,8 +383,8 @@ Partial Public Class Main
         Try
             df.ShowDialog()
         Catch ex As Exception
-            ' Errors from the delete dialog are swallowed so the form is still reset afterwards.
-            Dim ders As Integer = 1
+            ' Errors from the delete dialog are shown, and the form is still reset afterwards.
+            MessageBox.Show("Error in Delete Transactions: " & ex.Message, "Delete Transactions", MessageBoxButtons.OK)
         End Try
         ResetForm()
     End Sub
@@ -483,8 +483,9 @@ Partial Public Class Main
 
 
         ' Index 0 is the placeholder and -1 means no selection; either one clears the location and
-        ' disables both process buttons. This only applies when there is more than one item.
-        If cmbSelectLocation.SelectedIndex <= 0 And cmbSelectLocation.Items.Count > 1 Then
+        ' disables both process buttons. This applies when there is more than one item, or when
+        ' the only item is the placeholder.
+        If cmbSelectLocation.SelectedIndex <= 0 And (cmbSelectLocation.Items.Count > 1 Or cmbSelectLocation.Text = "<Select Entity>") Then
             lblReceiptsProcessed.Text = ""
             lblBillsProcessed.Text = ""
             SelectedLocation = ""

@@ -101,7 +101,7 @@ Public Class PaymentItemMap
                             Next
                         End If
                     End If
-                    If curTransactions.values.Count = 100 Then
+                    If curTransactions IsNot Nothing AndAlso curTransactions.values.Count = 100 Then
                         curOffset += 100
                     Else
                         exitLoop = False
@@ -235,25 +235,26 @@ Public Class PaymentItemMap
         noneItem.Id = ""
         noneItem.FullyQualifiedName = "<Not Selected>"
 
-        ' A list holding exactly one entry is neither sorted nor given a placeholder. Otherwise
-        ' the list is sorted by name (culture-aware compare) and the placeholder becomes entry 0.
-        If Not (parentAppSettings.qboPaymentMethodList.Count = 1) Then
+        ' A list holding exactly one entry, or already holding the placeholder, is neither sorted
+        ' nor given one. Otherwise the list is sorted by name (culture-aware compare) and the
+        ' placeholder becomes entry 0.
+        If Not (parentAppSettings.qboPaymentMethodList.Count = 1) AndAlso Not parentAppSettings.qboPaymentMethodList.Exists(Function(x) x.Id = "") Then
             parentAppSettings.qboPaymentMethodList.Sort(Function(x, y) x.Name.CompareTo(y.Name))
             parentAppSettings.qboPaymentMethodList.Insert(0, nonePaymentMethod)
 
         End If
-        If Not (parentAppSettings.qboDepositAccountList.Count = 1) Then
+        If Not (parentAppSettings.qboDepositAccountList.Count = 1) AndAlso Not parentAppSettings.qboDepositAccountList.Exists(Function(x) x.Id = "") Then
             parentAppSettings.qboDepositAccountList.Sort(Function(x, y) x.FullyQualifiedName.CompareTo(y.FullyQualifiedName))
             parentAppSettings.qboDepositAccountList.Insert(0, noneDepositAccount)
 
         End If
 
-        If Not (parentAppSettings.qboPaymentOffsetItemList.Count = 1) Then
+        If Not (parentAppSettings.qboPaymentOffsetItemList.Count = 1) AndAlso Not parentAppSettings.qboPaymentOffsetItemList.Exists(Function(x) x.Id = "") Then
             parentAppSettings.qboPaymentOffsetItemList.Sort(Function(x, y) x.FullyQualifiedName.CompareTo(y.FullyQualifiedName))
             parentAppSettings.qboPaymentOffsetItemList.Insert(0, noneItem)
 
         End If
-        If Not (parentAppSettings.qboRefundItemList.Count = 1) Then
+        If Not (parentAppSettings.qboRefundItemList.Count = 1) AndAlso Not parentAppSettings.qboRefundItemList.Exists(Function(x) x.Id = "") Then
             parentAppSettings.qboRefundItemList.Sort(Function(x, y) x.FullyQualifiedName.CompareTo(y.FullyQualifiedName))
             ' The same noneItem object is placed at the head of both the offset list and the
             ' refund list.
@@ -660,11 +661,11 @@ Public Class PaymentItemMap
 
                     Dim currentItem As AppClassHelper.PaymentXref = New AppClassHelper.PaymentXref
 
-                    currentItem.BlazeValue = Row.Cells(blazepaymentItemIdx).Value.ToString.Trim
-                    currentItem.QBPaymentMethodListID = Row.Cells(qbPaymentItemIdx).Value.ToString
-                    currentItem.QBDepositAccountListID = Row.Cells(qbDepositAccountIdx).Value.ToString
-                    currentItem.QBPaymentOffsetListID = Row.Cells(qbOffsetItemIdx).Value.ToString
-                    currentItem.QBRefundItemListID = Row.Cells(qbRefundItemIdx).Value.ToString
+                    currentItem.BlazeValue = Convert.ToString(Row.Cells(blazepaymentItemIdx).Value).Trim
+                    currentItem.QBPaymentMethodListID = Convert.ToString(Row.Cells(qbPaymentItemIdx).Value)
+                    currentItem.QBDepositAccountListID = Convert.ToString(Row.Cells(qbDepositAccountIdx).Value)
+                    currentItem.QBPaymentOffsetListID = Convert.ToString(Row.Cells(qbOffsetItemIdx).Value)
+                    currentItem.QBRefundItemListID = Convert.ToString(Row.Cells(qbRefundItemIdx).Value)
 
                     If Row.Cells(CutoffTimeidx).Value Is Nothing Then
                         Dim test As String = ""

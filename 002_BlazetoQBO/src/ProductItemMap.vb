@@ -236,19 +236,19 @@ Public Class ProductItemMap
         selectAssetAccountItem.FullyQualifiedName = "<Not Selected>"
 
         ' The "<Not Selected>" entry goes in at index 0 after sorting, so it heads the dropdown. A
-        ' list with exactly one entry is neither sorted nor given the entry. These lists belong to
-        ' parentAppSettings, so the change is seen wherever they are used.
-        If parentAppSettings.qboNonInventoryItemList.Count <> 1 Then
+        ' list with exactly one entry, or that already has the entry, is neither sorted nor given
+        ' it. These lists belong to parentAppSettings, so the change is seen wherever they are used.
+        If parentAppSettings.qboNonInventoryItemList.Count <> 1 AndAlso Not parentAppSettings.qboNonInventoryItemList.Exists(Function(x) x.Id = "") Then
             parentAppSettings.qboNonInventoryItemList.Sort(Function(x, y) x.FullyQualifiedName.CompareTo(y.FullyQualifiedName))
             parentAppSettings.qboNonInventoryItemList.Insert(0, selectItemItem)
         End If
 
-        If parentAppSettings.qboInvAssetAccountList.Count <> 1 Then
+        If parentAppSettings.qboInvAssetAccountList.Count <> 1 AndAlso Not parentAppSettings.qboInvAssetAccountList.Exists(Function(x) x.Id = "") Then
             parentAppSettings.qboInvAssetAccountList.Sort(Function(x, y) x.FullyQualifiedName.CompareTo(y.FullyQualifiedName))
             parentAppSettings.qboInvAssetAccountList.Insert(0, selectAssetAccountItem)
         End If
 
-        If parentAppSettings.qboCOGSAccountList.Count <> 1 Then
+        If parentAppSettings.qboCOGSAccountList.Count <> 1 AndAlso Not parentAppSettings.qboCOGSAccountList.Exists(Function(x) x.Id = "") Then
             parentAppSettings.qboCOGSAccountList.Sort(Function(x, y) x.FullyQualifiedName.CompareTo(y.FullyQualifiedName))
             ' The COGS list gets the same Account placeholder object as the asset account list.
             parentAppSettings.qboCOGSAccountList.Insert(0, selectAssetAccountItem)
@@ -352,6 +352,9 @@ Public Class ProductItemMap
             End If
 
             _comboBox.DrawMode = DrawMode.OwnerDrawFixed
+            ' The grid reuses its editing combo, so the handlers are removed before they are added.
+            RemoveHandler _comboBox.DrawItem, AddressOf Cb_DrawItem
+            RemoveHandler _comboBox.DropDownClosed, AddressOf Cb_DropDownClosed
             AddHandler _comboBox.DrawItem, AddressOf Cb_DrawItem
             AddHandler _comboBox.DropDownClosed, AddressOf Cb_DropDownClosed
         End If
@@ -518,9 +521,9 @@ Public Class ProductItemMap
 
                     ' Both combo cells must be non-Nothing here. Rows added by code and the new
                     ' row entered through RowEnter get "" for this reason.
-                    Blaze.BlazeValue = xRow.Cells(BlazeProductIdx).Value.ToString.Trim
-                    Blaze.QBItemListID = xRow.Cells(qbItemIdx).Value.ToString
-                    Blaze.QBCostOfGoodsSoldListID = xRow.Cells(qbCostOfGoodsSoldIdx).Value.ToString
+                    Blaze.BlazeValue = Convert.ToString(xRow.Cells(BlazeProductIdx).Value).Trim
+                    Blaze.QBItemListID = Convert.ToString(xRow.Cells(qbItemIdx).Value)
+                    Blaze.QBCostOfGoodsSoldListID = Convert.ToString(xRow.Cells(qbCostOfGoodsSoldIdx).Value)
 
                     BlazeProductXRefList.Add(Blaze)
                 End If

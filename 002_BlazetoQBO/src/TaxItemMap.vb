@@ -47,10 +47,9 @@ Public Class TaxItemMap
         Try
             blazeDataSource = New BlazeData
 
-            Dim taxList As New List(Of String)
-            taxList.Add(blazeDataSource.TaxesDescriptionName)
-            taxList.Add(blazeDataSource.TaxesRateName)
-            taxList.Add(blazeDataSource.TaxesIncludedName)
+            taxItemList.Add(blazeDataSource.TaxesDescriptionName)
+            taxItemList.Add(blazeDataSource.TaxesRateName)
+            taxItemList.Add(blazeDataSource.TaxesIncludedName)
 
         Catch ex As Exception
             MessageBox.Show("Exception Error: " & ex.Message, "Exception Error", MessageBoxButtons.OK)
@@ -159,10 +158,10 @@ Public Class TaxItemMap
         newEntryTaxItem.Id = ""
         newEntryTaxItem.FullyQualifiedName = "<Not Selected>"
 
-        ' The placeholder Id "" gives blank cells a value that exists in the combo list. This
-        ' sorts and inserts into the list held by parentAppSettings itself, so other users of
-        ' qboTaxItemList see the change.
-        If parentAppSettings.qboTaxItemList.Count <> 1 Then
+        ' The placeholder Id "" gives blank cells a value that exists in the combo list, so it is
+        ' added unless the list has it already. This sorts and inserts into the list held by
+        ' parentAppSettings itself, so other users of qboTaxItemList see the change.
+        If Not parentAppSettings.qboTaxItemList.Exists(Function(x) x.Id = "") Then
             parentAppSettings.qboTaxItemList.Sort(Function(x, y) x.FullyQualifiedName.CompareTo(y.FullyQualifiedName))
             parentAppSettings.qboTaxItemList.Insert(0, newEntryTaxItem)
         End If
@@ -307,8 +306,8 @@ Public Class TaxItemMap
 
     ''' <summary>
     ''' A blank or duplicate tax name fails validation. A blank QB item only raises a Yes/No
-    ''' warning, and Yes still saves. The first row with either blank ends the scan, so later rows
-    ''' are not checked.
+    ''' warning, and Yes still saves. A blank tax name ends the scan; a blank QB item does not, so
+    ''' later rows are still checked.
     ''' </summary>
     Private Function ValidateGrid() As Boolean
 
@@ -332,8 +331,8 @@ Public Class TaxItemMap
                     Else
                         allItemsSelected = False
                     End If
-                    Exit For
-                Else
+                End If
+                If gridValid Then
                     Dim rowIdx As Integer = 0
                     For Each dr As DataGridViewRow In dgvTaxItemMap.Rows
                         If Not dr.IsNewRow And gIdx <> rowIdx Then
