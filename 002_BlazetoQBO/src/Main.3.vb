@@ -2605,7 +2605,7 @@ Partial Public Class Main
                                 For Each CusxInv As Intuit.Ipp.Data.Invoice In colInvoice
                                     If classTrackingEnabled Then
                                         If classTrackingPerTxn Then
-                                            If CusxInv.ClassRef.Value = localItemClassID Then
+                                            If CusxInv.ClassRef IsNot Nothing AndAlso CusxInv.ClassRef.Value = localItemClassID Then
                                                 If Not sTxnNums = "" Then sTxnNums = sTxnNums & ", "
                                                 sTxnNums = sTxnNums & CusxInv.DocNumber
                                                 cSNum = cSNum + 1
@@ -2614,7 +2614,7 @@ Partial Public Class Main
                                             For Each lineItem As Intuit.Ipp.Data.Line In CusxInv.Line
                                                 Dim dLID As Intuit.Ipp.Data.LineDetailTypeEnum = lineItem.DetailType
                                                 If dLID = Intuit.Ipp.Data.LineDetailTypeEnum.SalesItemLineDetail Then
-                                                    If CType(lineItem.AnyIntuitObject, Intuit.Ipp.Data.SalesItemLineDetail).ClassRef.Value = localItemClassID Then
+                                                    If CType(lineItem.AnyIntuitObject, Intuit.Ipp.Data.SalesItemLineDetail).ClassRef IsNot Nothing AndAlso CType(lineItem.AnyIntuitObject, Intuit.Ipp.Data.SalesItemLineDetail).ClassRef.Value = localItemClassID Then
                                                         If Not sTxnNums = "" Then sTxnNums = sTxnNums & ", "
                                                         sTxnNums = sTxnNums & CusxInv.DocNumber
                                                         cSNum = cSNum + 1

@@ -36,10 +36,18 @@ Friend Module Program
         Return folder
     End Function
 
-    Friend Function Query(Of T)(text As String) As List(Of T)
+    Private Function Company() As QBOnlineHelper.QBOnlineHelper
         Dim connection = AppMethodHelper.qboConnection
-        Dim company As New QBOnlineHelper.QBOnlineHelper(connection.ClientID, connection.ClientSecret, connection.RedirectURL, "Production", connection.QueryBaseURL, "", "")
-        Return company.GetList(Of T)(text, New QBOnlineHelper.QBOnlineHelper.AuthTicketInfo With {.realmId = SampleRealm}, "")
+        Return New QBOnlineHelper.QBOnlineHelper(connection.ClientID, connection.ClientSecret, connection.RedirectURL, "Production", connection.QueryBaseURL, "", "")
+    End Function
+
+    Friend Function Query(Of T)(text As String) As List(Of T)
+        Return Company.GetList(Of T)(text, New QBOnlineHelper.QBOnlineHelper.AuthTicketInfo With {.realmId = SampleRealm}, "")
+    End Function
+
+    ''' <summary>Adds an entity to the sample company, as another user of it would.</summary>
+    Friend Function Store(Of T)(entity As T) As T
+        Return Company.Add(New QBOnlineHelper.QBOnlineHelper.AuthTicketInfo With {.realmId = SampleRealm}, entity)
     End Function
 
     Friend Function ReadLog() As String

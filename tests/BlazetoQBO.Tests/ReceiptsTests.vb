@@ -6,6 +6,17 @@ Public Class ReceiptsTests
         Return Query(Of Invoice)("SELECT * FROM Invoice").ToDictionary(Function(i) i.TxnDate)
     End Function
 
+    Private Shared Function Journal(day As Date) As String
+        Dim cogs = Query(Of JournalEntry)("SELECT * FROM JournalEntry WHERE TxnDate = '" & day.ToString("yyyy-MM-dd") & "'").Single
+        Assert.Equal("Sales COGS", cogs.PrivateNote)
+        Return String.Join("|", cogs.Line.Select(Function(l) CType(l.AnyIntuitObject, JournalEntryLineDetail).PostingType.ToString & " " &
+                                                             CType(l.AnyIntuitObject, JournalEntryLineDetail).AccountRef.Value & "=" & l.Amount.ToString("0.00")))
+    End Function
+
+    Private Shared Function SalesLines(invoice As Invoice) As IEnumerable(Of SalesItemLineDetail)
+        Return invoice.Line.Where(Function(l) TypeOf l.AnyIntuitObject Is SalesItemLineDetail).Select(Function(l) CType(l.AnyIntuitObject, SalesItemLineDetail))
+    End Function
+
     Private Shared Function Payments(day As Date) As String
         Return String.Join(" ", Query(Of Payment)("SELECT * FROM Payment WHERE TxnDate = '" & day.ToString("yyyy-MM-dd") & "'").
                                 Select(Function(p) p.PaymentMethodRef.Value & "=" & p.TotalAmt.ToString("0.00")))
@@ -35,17 +46,17 @@ Public Class ReceiptsTests
         ' Day two's debit refund leaves a negative debit total, moved by a credit memo.
         Assert.Equal({SecondDay}, Query(Of CreditMemo)("SELECT * FROM CreditMemo").Select(Function(c) c.TxnDate))
 
-        Dim cogs = Query(Of JournalEntry)("SELECT * FROM JournalEntry WHERE TxnDate = '2026-12-01'").Single
-        Assert.Equal("Sales COGS", cogs.PrivateNote)
-        Assert.Equal("Debit 5=15.00|Credit 3=15.00|Debit 6=18.00|Credit 4=18.00",
-                     String.Join("|", cogs.Line.Select(Function(l) CType(l.AnyIntuitObject, JournalEntryLineDetail).PostingType.ToString & " " &
-                                                                   CType(l.AnyIntuitObject, JournalEntryLineDetail).AccountRef.Value & "=" & l.Amount.ToString("0.00"))))
+        Assert.Equal("Debit 5=15.00|Credit 3=15.00|Debit 6=18.00|Credit 4=18.00", Journal(FirstDay))
         Assert.Equal(SecondDay, SavedEntity.ReceiptLastProcessed)
     End Sub
 
     <Fact>
     Public Sub HiddenRunPostsEveryEntity()
-        Dim main = OpenMain(NewEntity())
+        ' The first entity's shop is no longer served; the entity after it is still posted.
+        Dim closed = NewEntity()
+        closed.EntityName = "Petaluma"
+        closed.ShopKey = "CLOSED-SHOP"
+        Dim main = OpenMain(closed, NewEntity())
         SetField(main, "hideGUI", True)
         main.cbCutoffDate.Checked = True
         main.dtpCutoffDate.Value = FirstDay
@@ -56,6 +67,7 @@ Public Class ReceiptsTests
         End Using
         Assert.Equal({FirstDay}, Invoices.Keys)
         Assert.Equal(2, Query(Of Bill)("SELECT * FROM Bill").Count)
+        Assert.Contains("Invalid shop key", ReadLog)
         Assert.Contains("Begin Processing Entity Santa Rosa", ReadLog)
         Assert.Contains("Processing Completed", ReadLog)
     End Sub
@@ -63,10 +75,12 @@ Public Class ReceiptsTests
     <Fact>
     Public Sub DayAlreadyPostedIsNotPostedAgainForTheSameCustomer()
         Dim main = OpenMain(NewEntity())
+        ' The customer's invoice of that day with no class, as posted before class tracking.
+        Store(New Invoice With {.CustomerRef = New ReferenceType With {.Value = "70"}, .TxnDate = FirstDay, .TxnDateSpecified = True, .Line = {}})
         Run(main, main.btnProcessReceipts, singleDate:=FirstDay)
         Dim shown = Run(main, main.btnProcessReceipts, singleDate:=FirstDay)
         Assert.Contains("already exists for " & FirstDay.ToShortDateString, shown)
-        Assert.Single(Invoices)
+        Assert.Single(Query(Of Invoice)("SELECT * FROM Invoice").Where(Function(i) i.ClassRef IsNot Nothing))
         ' A single date leaves the saved date as it was.
         Assert.Equal(FirstDay.AddDays(-1), SavedEntity.ReceiptLastProcessed)
 
@@ -75,7 +89,7 @@ Public Class ReceiptsTests
         entity.QBReceiptCustomerItemID = "71"
         SaveSetup(entity)
         Run(main, main.btnProcessReceipts, singleDate:=FirstDay)
-        Assert.Equal(2, Query(Of Invoice)("SELECT * FROM Invoice WHERE TxnDate = '2026-12-01'").Count)
+        Assert.Equal(3, Query(Of Invoice)("SELECT * FROM Invoice WHERE TxnDate = '2026-12-01'").Count)
         Assert.Single(Query(Of Invoice)("SELECT * FROM Invoice WHERE CustomerRef = '71'"))
     End Sub
 
@@ -94,9 +108,68 @@ Public Class ReceiptsTests
     Public Sub TaxTypeNotIncludedStopsTheInvoice()
         Dim entity = NewEntity()
         entity.TaxItemXref.Single(Function(x) x.BlazeValue = "State").Include = False
+        entity.TaxItemXref.RemoveAll(Function(x) x.BlazeValue = "City")
         Dim main = OpenMain(entity)
-        Assert.Contains("Invoice not created.  Tax Item not setup for: State", Run(main, main.btnProcessReceipts, cutoff:=FirstDay))
+        Dim shown = Run(main, main.btnProcessReceipts, cutoff:=FirstDay)
+        Assert.Contains("Invoice not created.  Tax Item not setup for: State", shown)
+        Assert.Contains("Invoice not created.  Tax Item not setup for: City", shown)
         Assert.Empty(Invoices)
+    End Sub
+
+    <Fact>
+    Public Sub RefundsComeOffTheDaysTotalsOnce()
+        ' Day two's refund takes back edibles with city tax in their price, paid back on two debit
+        ' payments.
+        Dim entity = NewEntity()
+        entity.ShopKey = ShopWith("REFUND-SHOP",
+            Sub(shop)
+                Dim refund = shop("transactions").Single(Function(t) CStr(t("id")) = "trans-1008")
+                Dim item = refund("cart")("items")(0)
+                item("productId") = "prod-gummies"
+                item("cogs") = 10
+                item("taxResult")("totalCityPreTax") = 2
+                For Each amount In {"amount", "paymentReceived", "total"}
+                    refund("payments")(0)(amount) = 25.05
+                Next
+                CType(refund("payments"), Newtonsoft.Json.Linq.JArray).Add(refund("payments")(0).DeepClone)
+            End Sub)
+        entity.SeparateTax = True
+        entity.ShowReturn = True
+        ' Edibles share the flower cost of goods account.
+        entity.ProductXref.Single(Function(x) x.BlazeValue = "Edibles").QBCostOfGoodsSoldListID = "5"
+        Dim main = OpenMain(entity)
+        Run(main, main.btnProcessReceipts, singleDate:=SecondDay)
+
+        ' The refund line is what was paid back less the tax in the price, taken off once.
+        Dim invoice = Query(Of Invoice)("SELECT * FROM Invoice").Single
+        Assert.Equal(-48.1D, invoice.Line.Single(Function(l) TypeOf l.AnyIntuitObject Is SalesItemLineDetail AndAlso
+                                                            CType(l.AnyIntuitObject, SalesItemLineDetail).ItemRef.Value = "27").Amount)
+        ' The edibles' net refund is netted on the shared account, so the entry balances.
+        Assert.Equal("Debit 5=28.00|Credit 3=30.00|Debit 4=2.00", Journal(SecondDay))
+    End Sub
+
+    <Fact>
+    Public Sub BreakoutByClassPostsEachConsumerTypeOnItsClass()
+        Dim entity = NewEntity()
+        entity.ShopKey = ShopWith("MEDICAL-SHOP",
+            Sub(shop) shop("transactions").Single(Function(t) CStr(t("id")) = "trans-1007")("cart")("consumerType") = "MedicinalState")
+        entity.BreakoutAdultMedical = True
+        entity.GroupAdultMedicalBy = "Class"
+        entity.GroupMedicalThirdPartyBy = "With Adult"
+        entity.AdultUseSuffix = "REC"
+        entity.MedUseSuffix = "MED"
+        Dim main = OpenMain(entity)
+        Dim medical = Store(New [Class] With {.FullyQualifiedName = "Medical Use", .Active = True})
+        Run(main, main.btnProcessReceipts, singleDate:=SecondDay)
+        Dim lines = SalesLines(Query(Of Invoice)("SELECT * FROM Invoice").Single)
+        Assert.Equal(medical.Id, lines.Single(Function(l) l.ItemRef.Value = "41").ClassRef.Value)
+    End Sub
+
+    <Fact>
+    Public Sub WithoutEntitiesNothingCanBeProcessed()
+        Dim main = OpenMain()
+        Assert.False(main.btnProcessReceipts.Enabled)
+        Assert.False(main.btnProcessBills.Enabled)
     End Sub
 
     <Fact>

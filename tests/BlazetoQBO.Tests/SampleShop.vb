@@ -1,5 +1,6 @@
 Imports System.IO
 Imports System.Net
+Imports Newtonsoft.Json.Linq
 Imports Blaze_to_QBO.AppClassHelper
 
 ''' <summary>
@@ -32,6 +33,15 @@ Friend Module SampleShop
         Dim started = Server.Value
     End Sub
 
+    ''' <summary>Serves a copy of the sample shop, changed by change, under another shop key.</summary>
+    Friend Function ShopWith(key As String, change As Action(Of JObject)) As String
+        StartBlaze()
+        Dim shop = JObject.Parse(File.ReadAllText(Path.Combine(BlazeData, ShopKey & ".json")))
+        change(shop)
+        File.WriteAllText(Path.Combine(BlazeData, key & ".json"), shop.ToString)
+        Return key
+    End Function
+
     Friend Function NewEntity() As BlazeEntity
         Return New BlazeEntity With {
             .Id = Guid.NewGuid, .EntityName = "Santa Rosa", .ShopKey = ShopKey, .ShopKeyValid = True, .QBORealmID = SampleRealm,
@@ -56,25 +66,25 @@ Friend Module SampleShop
     End Function
 
     ''' <summary>Saves the entity and the sample company's connection as the program's settings.</summary>
-    Friend Sub SaveSetup(entity As BlazeEntity)
+    Friend Sub SaveSetup(ParamArray entities As BlazeEntity())
         Dim setup As New AppSettings
         setup.QBFileInfoList.Add(New QBFileInfo With {.Id = Guid.NewGuid, .QBCompanyname = "Green Leaf Dispensary", .QBPathOrRealm = SampleRealm,
                                                      .QBVersion = "QBO", .AuthTicket = "ticket", .RefreshToken = "refresh"})
-        setup.BlazeEntitySettings.Add(entity)
+        setup.BlazeEntitySettings.AddRange(entities)
         setup.Save(Path.Combine(Settings.CommonDataFolder, Blaze_to_QBO.My.MyProject.Application.Info.ProductName & ".XML"))
         AppMethodHelper.appSettings = New AppSettings(Settings.CommonDataFolder)
     End Sub
 
     ''' <summary>The Blaze stand-in, the sample company and the entity saved as the program's setup.</summary>
-    Friend Sub SetUpShop(entity As BlazeEntity)
+    Friend Sub SetUpShop(ParamArray entities As BlazeEntity())
         StartBlaze()
         UseSampleCompany()
-        SaveSetup(entity)
+        SaveSetup(entities)
     End Sub
 
     ''' <summary>The main window with the shop set up, after a start behind the licence check.</summary>
-    Friend Function OpenMain(entity As BlazeEntity) As Main
-        SetUpShop(entity)
+    Friend Function OpenMain(ParamArray entities As BlazeEntity()) As Main
+        SetUpShop(entities)
         Return ResetMain()
     End Function
 
