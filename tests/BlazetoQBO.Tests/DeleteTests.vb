@@ -26,16 +26,37 @@ Public Class DeleteTests
         Run(main, main.btnProcessReceipts, cutoff:=SecondDay)
         Assert.Equal("1 2", Dates(Of Payment)())
         Assert.Equal("2", Dates(Of CreditMemo)())
+        ' Another location sells to the same customer, on its own class.
+        Dim other = Store(New CreditMemo With {.CustomerRef = New ReferenceType With {.Value = "70"}, .ClassRef = New ReferenceType With {.Value = "51"},
+                                               .TxnDate = SecondDay, .TxnDateSpecified = True, .Line = {}})
 
+        Dim enabledWithoutType As Boolean
         Dim shown = InDeleteDialog(main, Sub(dialog)
                                              dialog.dtStartDelete.Value = SecondDay
+                                             enabledWithoutType = dialog.btnProcess.Enabled
+                                             dialog.cbSales.Checked = True
                                              Click(dialog.btnProcess)
                                          End Sub)
+        Assert.False(enabledWithoutType)
         Assert.Contains("Processing is completed.", shown)
         Assert.Equal("1", Dates(Of Invoice)())
         Assert.Equal("1", Dates(Of Payment)())
-        Assert.Equal("", Dates(Of CreditMemo)())
+        Assert.Equal({other.Id}, Query(Of CreditMemo)("SELECT * FROM CreditMemo").Select(Function(c) c.Id))
         Assert.Equal("1", Dates(Of JournalEntry)())
+    End Sub
+
+    <Fact>
+    Public Sub FailedLookupIsShown()
+        Dim main = OpenMain(NewEntity())
+        Dim company = IO.Path.Combine(Environment.GetEnvironmentVariable("QBO_COMPANY_FOLDER"), SampleRealm & ".json")
+        Dim shown = InDeleteDialog(main, Sub(dialog)
+                                             ' QuickBooks Online stops answering for the company once it is connected.
+                                             IO.File.Move(company, company & ".away")
+                                             dialog.cbSales.Checked = True
+                                             Click(dialog.btnProcess)
+                                         End Sub)
+        Assert.Contains("Exception error deleting Invoices", shown)
+        Assert.Contains("Exception error deleting the Sales COGS Journal Entries", shown)
     End Sub
 
     <Fact>

@@ -51,6 +51,9 @@ Public Class SettingsTests
         Using boxes As New Dialogs
             Dim tree = OpenSettings("General")
             tree.txtSharedFolder.Text = folder
+            ' Browsing and cancelling keeps the folder.
+            Click(tree.btnBrowseSharedFolder)
+            Assert.Equal(folder, tree.txtSharedFolder.Text)
             tree.txtLogRetention.Text = "45"
             tree.cbTrxLogging.Checked = True
             Click(tree.btnSave)
@@ -79,6 +82,23 @@ Public Class SettingsTests
             tree.Close()
             Assert.Empty(boxes.Texts)
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub SavingACompanyKeepsItsReportingLogin()
+        SetUpShop(NewEntity())
+        Dim setup As New AppSettings(Settings.CommonDataFolder)
+        setup.QBFileInfoList.Single.ReportingUser = "reports"
+        setup.QBFileInfoList.Single.ReportingPassword = "secret"
+        setup.Save(IO.Path.Combine(Settings.CommonDataFolder, Blaze_to_QBO.My.MyProject.Application.Info.ProductName & ".XML"))
+        Using boxes As New Dialogs
+            Dim tree = OpenSettings("QB Files")
+            Pick(tree.lbQBFiles, 0)
+            Click(tree.btnSaveQBFiles)
+            tree.Close()
+        End Using
+        Dim saved = New AppSettings(Settings.CommonDataFolder).QBFileInfoList.Single
+        Assert.Equal("reports|secret", saved.ReportingUser & "|" & saved.ReportingPassword)
     End Sub
 
     <Fact>
@@ -126,9 +146,13 @@ Public Class SettingsTests
 
     <Fact>
     Public Sub AddNamesWhatIsMissing()
+        Dim entity = NewEntity()
+        entity.InvAdjustLastProcessed = FirstDay
         Using boxes As New Dialogs
-            Dim tree = OpenEntity(NewEntity())
+            Dim tree = OpenEntity(entity)
             Click(tree.btnEntityClear)
+            ' The new entity takes no date from the one viewed before.
+            Assert.Equal(tree.dtInvAdjustProcessed.MinDate, tree.currentEntity.InvAdjustLastProcessed)
             tree.txtEntityName.Text = "santa rosa"
             tree.cbBreakoutAdultMedical.Checked = True
             tree.cmbGroupAdultMedicalBy.SelectedItem = "Class"
@@ -199,20 +223,55 @@ Public Class SettingsTests
             End Sub)
         Assert.Contains("The Blaze Product 'flower' is already in the cross reference table.", shown)
         Assert.Equal(2, SavedEntity.ProductXref.Count)
+
+        ' A row with no QB tax item does not end the check of the rows after it.
+        shown = MapAndUpdate(Of TaxItemMap)(NewEntity(), Function(t) t.lnkMapTaxes,
+            Sub(map)
+                map.dgvTaxItemMap.Rows(0).Cells("QB Tax Item").Value = ""
+                Dim added = map.dgvTaxItemMap.Rows.Add()
+                map.dgvTaxItemMap.Rows(added).Cells("Blaze Tax").Value = "state"
+                map.dgvTaxItemMap.Rows(added).Cells("QB Tax Item").Value = "31"
+                Click(map.btnUpdate)
+                map.Close()
+            End Sub)
+        Assert.Contains("The blaze Tax 'state' is already in the cross reference table.", shown)
+        Assert.Equal(6, SavedEntity.TaxItemXref.Count)
     End Sub
 
     <Fact>
     Public Sub InventoryAssetMapKeepsTheChoices()
         Dim entity = NewEntity()
         entity.InvAssetProductXref = Nothing
+        Dim leftRow As Exception = Nothing
         Dim shown = MapAndUpdate(Of InvAssetAcctMap)(entity, Function(t) t.LnkMapInvAssetAccts,
             Sub(map)
                 Click(map.btnRefresh)
+                ' A row given an account and no product type, left as a user moves on.
+                Dim added = map.dgvInvAssetMap.Rows.Add()
+                map.dgvInvAssetMap.Rows(added).Cells("QB Inventory Asset").Value = "3"
+                leftRow = Record.Exception(Sub() CallPrivate(map.dgvInvAssetMap, "OnRowValidated", New DataGridViewCellEventArgs(0, added)))
+                map.dgvInvAssetMap.Rows.RemoveAt(added)
                 SetColumn(map.dgvInvAssetMap, "QB Inventory Asset", "3")
                 Click(map.btnUpdate)
             End Sub)
         Assert.Equal("", shown)
+        Assert.Null(leftRow)
         Assert.Equal({"Edibles=3", "Flower=3", "Old Stock=3"}, SavedEntity.InvAssetProductXref.Select(Function(x) x.BlazeValue & "=" & x.QbInventoryAssetListID))
+    End Sub
+
+    <Fact>
+    Public Sub MapsOpenedAgainOfferOnePlaceholder()
+        Using boxes As New Dialogs
+            Dim tree = OpenEntity(NewEntity())
+            For Each link In {tree.lnkMapProducts, tree.LnkMapInvAssetAccts, tree.lnkMapPayments, tree.lnkMapTaxes, tree.lnkMapProducts, tree.lnkMapPayments, tree.lnkMapTaxes}
+                CallPrivate(link, "OnLinkClicked", New LinkLabelLinkClickedEventArgs(link.Links(0)))
+            Next
+            For Each list As IEnumerable In {tree.qboNonInventoryItemList, tree.qboInvAssetAccountList, tree.qboCOGSAccountList, tree.qboPaymentMethodList,
+                                             tree.qboDepositAccountList, tree.qboPaymentOffsetItemList, tree.qboRefundItemList, tree.qboTaxItemList}
+                Assert.Single(list.Cast(Of Intuit.Ipp.Data.IntuitEntity), Function(entry) entry.Id = "")
+            Next
+            tree.Close()
+        End Using
     End Sub
 
     <Fact>
