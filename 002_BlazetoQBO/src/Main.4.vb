@@ -330,8 +330,8 @@ Partial Public Class Main
     End Function
 
     ''' <summary>
-    ''' Returns the vendor from the Add call on success. Errors are caught and logged here rather
-    ''' than thrown to the caller.
+    ''' Returns the vendor from the Add call on success, or Nothing when the Add fails. Errors are
+    ''' caught and logged here rather than thrown to the caller.
     ''' </summary>
     Private Function AddVendor(ByVal _authTicketInfo As QBOnlineHelper.QBOnlineHelper.AuthTicketInfo, ByVal _qBOnlineHelper As QBOnlineHelper.QBOnlineHelper,
                                ByVal entity As AppClassHelper.BlazeEntity, ByVal vendorName As String,
@@ -390,6 +390,8 @@ Partial Public Class Main
         Try
             vendor = _qBOnlineHelper.Add(Of Vendor)(_authTicketInfo, vendor)
         Catch ex As Exception
+            ' The vendor was not stored, so none is handed back.
+            vendor = Nothing
             msg = "Vendor not added: QuickBooks SDK error while processing " & entity.EntityName & ", Vendor " & vendorName
             summaryList.Add(entity.EntityName, entity.ShopKey, processType, processingDate, msg & ". See logs for more information.")
             summaryErrorList.Add(entity.EntityName, entity.ShopKey, processType, processingDate, msg & ". See logs for more information.")

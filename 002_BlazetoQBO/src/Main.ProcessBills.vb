@@ -226,7 +226,7 @@ Partial Public Class Main
             vendorTable.Rows.Add((po.vendor.firstName & " " & po.vendor.lastName).Trim, po.vendor.phone, po.vendor.email, address)
             vendor = AddVendor(_authTicketInfo, _qBOnlineHelper, entity, vendorName, vendorTable.Rows(0), "Bills", billProcessDate)
         End If
-        If String.IsNullOrEmpty(vendor.Id) Then Return NotCreated(entity, billProcessDate, "Vendor '" & vendorName & "' is not in QuickBooks. Bill not created for PO " & po.poNumber & ".")
+        If vendor Is Nothing OrElse String.IsNullOrEmpty(vendor.Id) Then Return NotCreated(entity, billProcessDate, "Vendor '" & vendorName & "' is not in QuickBooks. Bill not created for PO " & po.poNumber & ".")
 
         Dim docNumber As String = po.poNumber
         If Not entity.AlwaysUsePONo.GetValueOrDefault AndAlso Not String.IsNullOrEmpty(po.reference) Then docNumber = po.reference

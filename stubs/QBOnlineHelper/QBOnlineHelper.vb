@@ -143,6 +143,11 @@ Public Class QBOnlineHelper
     Public Function Add(Of T)(ati As AuthTicketInfo, entity As T) As T
         Dim company = Load(ati)
         Dim stored = CType(CObj(entity), IntuitEntity)
+        Dim name = TryCast(stored, NameBase)
+        ' Like the service, a name may be used once among customers and vendors.
+        If name IsNot Nothing AndAlso company.Customer.Cast(Of NameBase).Concat(company.Vendor).Any(Function(n) String.Equals(n.DisplayName, name.DisplayName, StringComparison.OrdinalIgnoreCase)) Then
+            Throw New Exception("Duplicate Name Exists Error: " & name.DisplayName)
+        End If
         stored.Id = company.NextId.ToString
         company.NextId += 1
         Dim lines = If(TryCast(stored, Transaction)?.Line, New Line() {})
@@ -155,7 +160,6 @@ Public Class QBOnlineHelper
             If String.IsNullOrEmpty(sale.DocNumber) Then sale.DocNumber = sale.Id
         End If
         If TypeOf stored Is Bill Then CType(stored, Bill).TotalAmt = lines.Sum(Function(l) l.Amount)
-        Dim name = TryCast(stored, NameBase)
         If name IsNot Nothing AndAlso String.IsNullOrEmpty(name.FullyQualifiedName) Then name.FullyQualifiedName = name.DisplayName
         EntityList(Of T)(company).Add(entity)
         Save(ati, company)

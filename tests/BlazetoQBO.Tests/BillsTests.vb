@@ -42,6 +42,16 @@ Public Class BillsTests
     End Sub
 
     <Fact>
+    Public Sub VendorNameTakenByACustomerLeavesItsPurchaseOrderUnbilled()
+        Dim main = OpenMain(NewEntity())
+        Store(New Customer With {.DisplayName = "Emerald Farms", .Active = True})
+        Run(main, main.btnProcessBills, cutoff:=FirstDay, answer:=DialogResult.No)
+        Assert.Equal({"PO-5002"}, Query(Of Bill)("SELECT * FROM Bill").Select(Function(b) b.DocNumber))
+        Assert.Contains("Vendor not added", ReadLog)
+        Assert.DoesNotContain("Vendor 'Emerald Farms' has been added", ReadLog)
+    End Sub
+
+    <Fact>
     Public Sub WithoutAlwaysUsePONoTheBillTakesTheReference()
         Dim entity = NewEntity()
         entity.AlwaysUsePONo = False

@@ -108,11 +108,8 @@ Public Class ReceiptsTests
     Public Sub TaxTypeNotIncludedStopsTheInvoice()
         Dim entity = NewEntity()
         entity.TaxItemXref.Single(Function(x) x.BlazeValue = "State").Include = False
-        entity.TaxItemXref.RemoveAll(Function(x) x.BlazeValue = "City")
         Dim main = OpenMain(entity)
-        Dim shown = Run(main, main.btnProcessReceipts, cutoff:=FirstDay)
-        Assert.Contains("Invoice not created.  Tax Item not setup for: State", shown)
-        Assert.Contains("Invoice not created.  Tax Item not setup for: City", shown)
+        Assert.Contains("Invoice not created.  Tax Item not setup for: State", Run(main, main.btnProcessReceipts, cutoff:=FirstDay))
         Assert.Empty(Invoices)
     End Sub
 

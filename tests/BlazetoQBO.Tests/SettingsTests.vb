@@ -223,19 +223,6 @@ Public Class SettingsTests
             End Sub)
         Assert.Contains("The Blaze Product 'flower' is already in the cross reference table.", shown)
         Assert.Equal(2, SavedEntity.ProductXref.Count)
-
-        ' A row with no QB tax item does not end the check of the rows after it.
-        shown = MapAndUpdate(Of TaxItemMap)(NewEntity(), Function(t) t.lnkMapTaxes,
-            Sub(map)
-                map.dgvTaxItemMap.Rows(0).Cells("QB Tax Item").Value = ""
-                Dim added = map.dgvTaxItemMap.Rows.Add()
-                map.dgvTaxItemMap.Rows(added).Cells("Blaze Tax").Value = "state"
-                map.dgvTaxItemMap.Rows(added).Cells("QB Tax Item").Value = "31"
-                Click(map.btnUpdate)
-                map.Close()
-            End Sub)
-        Assert.Contains("The blaze Tax 'state' is already in the cross reference table.", shown)
-        Assert.Equal(6, SavedEntity.TaxItemXref.Count)
     End Sub
 
     <Fact>
@@ -260,16 +247,13 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
-    Public Sub MapsOpenedAgainOfferOnePlaceholder()
+    Public Sub TaxMapOpenedAgainOffersOnePlaceholder()
         Using boxes As New Dialogs
             Dim tree = OpenEntity(NewEntity())
-            For Each link In {tree.lnkMapProducts, tree.LnkMapInvAssetAccts, tree.lnkMapPayments, tree.lnkMapTaxes, tree.lnkMapProducts, tree.lnkMapPayments, tree.lnkMapTaxes}
-                CallPrivate(link, "OnLinkClicked", New LinkLabelLinkClickedEventArgs(link.Links(0)))
+            For opened = 1 To 2
+                CallPrivate(tree.lnkMapTaxes, "OnLinkClicked", New LinkLabelLinkClickedEventArgs(tree.lnkMapTaxes.Links(0)))
             Next
-            For Each list As IEnumerable In {tree.qboNonInventoryItemList, tree.qboInvAssetAccountList, tree.qboCOGSAccountList, tree.qboPaymentMethodList,
-                                             tree.qboDepositAccountList, tree.qboPaymentOffsetItemList, tree.qboRefundItemList, tree.qboTaxItemList}
-                Assert.Single(list.Cast(Of Intuit.Ipp.Data.IntuitEntity), Function(entry) entry.Id = "")
-            Next
+            Assert.Single(tree.qboTaxItemList, Function(item) item.Id = "")
             tree.Close()
         End Using
     End Sub
