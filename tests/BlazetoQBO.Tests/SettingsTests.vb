@@ -261,13 +261,13 @@ Public Class SettingsTests
     <Fact>
     Public Sub PaymentMapListsTheLastMonthsPaymentTypes()
         ' A shop whose sample sales were made yesterday, inside the month the dialog looks at.
-        Dim shop = Newtonsoft.Json.Linq.JObject.Parse(IO.File.ReadAllText(IO.Path.Combine(BlazeData, ShopKey & ".json")))
-        For Each sale In shop("transactions")
-            sale("processedTime") = CLng((Date.Today.AddDays(-1).AddHours(12) - New DateTime(1970, 1, 1)).TotalMilliseconds)
-        Next
-        IO.File.WriteAllText(IO.Path.Combine(BlazeData, "RECENT-SHOP.json"), shop.ToString)
         Dim entity = NewEntity()
-        entity.ShopKey = "RECENT-SHOP"
+        entity.ShopKey = ShopWith("RECENT-SHOP",
+            Sub(shop)
+                For Each sale In shop("transactions")
+                    sale("processedTime") = CLng((Date.Today.AddDays(-1).AddHours(12) - New DateTime(1970, 1, 1)).TotalMilliseconds)
+                Next
+            End Sub)
         entity.PaymentItemXref = Nothing
         Dim listed As String = ""
         Dim shown = MapAndUpdate(Of PaymentItemMap)(entity, Function(t) t.lnkMapPayments,
