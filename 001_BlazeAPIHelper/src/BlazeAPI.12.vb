@@ -88,7 +88,7 @@ Partial Public Class BlazeAPI
             ''' rate.
             ''' </summary>
             Public Property cityTax As Product_Citytax
-            Public Property countyTax As Prouct_Countytax
+            Public Property countyTax As Product_Countytax
             Public Property stateTax As Product_Statetax
             Public Property federalTax As Product_Federaltax
         End Class
@@ -114,7 +114,7 @@ Partial Public Class BlazeAPI
             Public Property displayName As String
         End Class
 
-        Partial Public Class Prouct_Countytax
+        Partial Public Class Product_Countytax
             Public Property id As String
             Public Property created As Long
             Public Property modified As Long

@@ -8,7 +8,7 @@ Partial Public Class BlazeAPI
     Partial Public Class APIProduct
 
 
-        Partial Public Class Prouct_Countytax
+        Partial Public Class Product_Countytax
             Public Property companyId As String
             Public Property shopId As String
             Public Property dirty As Boolean
@@ -73,30 +73,30 @@ Partial Public Class BlazeAPI
         ''' </summary>
         Public Shared Function GetPurchaseOrders(PartnerKey As String, authKey As String, NextProcessDate As String, skip As String, Optional limit As String = "100") As APIPurchaseOrders.PurchaseOrder
             Dim responseOK As Boolean = False
-            Dim stext As String = ""
-            Dim temp As PurchaseOrder = Nothing
+            Dim responseText As String = ""
+            Dim result As PurchaseOrder = Nothing
             ' Both startDate and endDate get NextProcessDate, so the request covers that single
             ' date. Values go into the query string unencoded, and skip and limit select the page.
-            Dim addText As String = "?partner_key=" & PartnerKey & "&Authorization=" & authKey & "&startDate=" & NextProcessDate & "&endDate=" & NextProcessDate & "&limit=" & limit & "&skip=" & skip
+            Dim Params As String = "?partner_key=" & PartnerKey & "&Authorization=" & authKey & "&startDate=" & NextProcessDate & "&endDate=" & NextProcessDate & "&limit=" & limit & "&skip=" & skip
 
             Try
-                Dim response1 As WebResponse = GetWebResponse(BlazeAPI._getPurchaseOrderEndpoint, PartnerKey, authKey, addText)  'get the response....
+                Dim response As WebResponse = GetWebResponse(BlazeAPI._getPurchaseOrderEndpoint, PartnerKey, authKey, Params)  'get the response....
 
-                If CType(response1, HttpWebResponse).StatusDescription.ToUpper() = "OK" Then
+                If CType(response, HttpWebResponse).StatusDescription.ToUpper() = "OK" Then
                     responseOK = True
                 End If
 
-                If (response1 IsNot Nothing) Then
-                    stext = GetResponseString(response1)  'get the text from the response
+                If (response IsNot Nothing) Then
+                    responseText = GetResponseString(response)  'get the text from the response
                 End If
 
                 ' An empty reply returns Nothing, not an empty PurchaseOrder, so callers must
                 ' check for Nothing.
-                If Not String.IsNullOrEmpty(stext) Then
-                    temp = Newtonsoft.Json.JsonConvert.DeserializeObject(Of PurchaseOrder)(stext)  'save it
+                If Not String.IsNullOrEmpty(responseText) Then
+                    result = Newtonsoft.Json.JsonConvert.DeserializeObject(Of PurchaseOrder)(responseText)  'save it
                 End If
 
-                Return temp
+                Return result
 
 
             Catch ex As Exception
