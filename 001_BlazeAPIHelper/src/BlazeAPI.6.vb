@@ -10,7 +10,6 @@ Partial Public Class BlazeAPI
 
             Public Property displayName As String
 
-            ' End of the class
         End Class
 
         ''' <summary>
@@ -55,7 +54,6 @@ Partial Public Class BlazeAPI
             Public Property taxOrder As String
 
             Public Property displayName As String
-            ' End of the class
         End Class
 
         Public Class Statetax1
@@ -88,7 +86,6 @@ Partial Public Class BlazeAPI
             Public Property taxOrder As String
 
             Public Property displayName As String
-            ' End of the class
         End Class
 
         Public Class Federaltax1
@@ -121,10 +118,7 @@ Partial Public Class BlazeAPI
             Public Property taxOrder As String
 
             Public Property displayName As String
-            ' End of the class
         End Class
 
-        ' End of the class
     End Class
-    ' End of the class
 End Class

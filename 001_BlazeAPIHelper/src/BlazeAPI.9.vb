@@ -68,7 +68,6 @@ Partial Public Class BlazeAPI
     Partial Public Class APIProduct
 
         Public Shared Function GetProduct(ByVal PartnerKey As String, ByVal authKey As String, ByVal ProductID As String) As Product
-            Dim success As Boolean = False
             Dim result As String = ""
 
             Dim Item As Product = Nothing

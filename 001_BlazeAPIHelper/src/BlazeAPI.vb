@@ -57,8 +57,7 @@ Partial Public Class BlazeAPI
     Private Shared Function BuildEndpointURL(ByVal apiEndpoint As String) As String
         ' The base URL ends in "/", so Path.Combine adds no separator, e.g. "transactions" gives
         ' ".../partner/transactions".
-        Dim URL As String = Path.Combine(Path.Combine(_baseURL), apiEndpoint)
-        Return URL
+        Return Path.Combine(_baseURL, apiEndpoint)
     End Function
     Private Shared Function GetResponseString(ByRef response As WebResponse) As String
         Dim sList As String = ""
