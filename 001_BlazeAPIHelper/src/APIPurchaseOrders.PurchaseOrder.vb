@@ -22,8 +22,7 @@ Partial Public Class BlazeAPI
 
         End Class
         ''' <summary>
-        ''' Property names must match the JSON keys for Newtonsoft to fill them. Unlike the county
-        ''' record, this one also carries id, created, modified, deleted and updated.
+        ''' Property names must match the JSON keys for Newtonsoft to fill them.
         ''' </summary>
         Public Class Product_Statetax
             Public Property id As String

@@ -97,10 +97,6 @@ Partial Public Class BlazeAPI
             Public Property displayName As String
         End Class
         Partial Public Class Federaltax2
-            ''' <summary>
-            ''' This class lacks activeExciseTax, taxOrder and displayName, so those keys are
-            ''' dropped when deserializing.
-            ''' </summary>
             Public Property id As String
             Public Property created As Long
             Public Property modified As Long

@@ -91,9 +91,6 @@ Partial Public Class BlazeAPI
             Property displayName As String
         End Class
         Partial Public Class Federaltax
-            ''' <summary>
-            ''' Unlike the city, county and state entries, this one has no taxOrder or displayName.
-            ''' </summary>
             Property id As String
             Property created As Long
             Property modified As Long

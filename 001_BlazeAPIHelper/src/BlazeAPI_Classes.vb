@@ -206,11 +206,6 @@ Partial Public Class BlazeAPI
 
         Partial Public Class Value
 
-            ''' <summary>
-            ''' Value holds only these four fields. JSON fields without a matching property, such as
-            ''' name or unitType, are skipped by Newtonsoft's default settings, so they are lost
-            ''' when read.
-            ''' </summary>
             Public Property id As String
 
             Public Property created As Long
