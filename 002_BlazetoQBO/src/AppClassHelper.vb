@@ -36,22 +36,22 @@ Public Class AppClassHelper
         End Sub
         Sub New(ByVal sharedFolder As String)
             ' Recommended way to initialize
-            Dim _ApplicationClassHelper As New AppSettings
+            Dim savedSettings As New AppSettings
             strXMLAppSettingsFullFileName = BuildFullFilename(sharedFolder, My.Application.Info.ProductName & ".XML", "\")
 
             If File.Exists(strXMLAppSettingsFullFileName) Then
                 ' The File.Exists check matters because FileMode.Open throws when the file is
                 ' absent.
-                _ApplicationClassHelper = Deserialize(Of AppSettings)(strXMLAppSettingsFullFileName)
+                savedSettings = Deserialize(Of AppSettings)(strXMLAppSettingsFullFileName)
             End If
             ' Nothing here means the root element did not match AppSettings, and the defaults
             ' above are kept.
-            If _ApplicationClassHelper IsNot Nothing Then
+            If savedSettings IsNot Nothing Then
                 ' Copy the Read application
-                QBFileInfoList = _ApplicationClassHelper.QBFileInfoList
-                TrxLogging = _ApplicationClassHelper.TrxLogging
-                LogFileRetention = _ApplicationClassHelper.LogFileRetention
-                BlazeEntitySettings = _ApplicationClassHelper.BlazeEntitySettings
+                QBFileInfoList = savedSettings.QBFileInfoList
+                TrxLogging = savedSettings.TrxLogging
+                LogFileRetention = savedSettings.LogFileRetention
+                BlazeEntitySettings = savedSettings.BlazeEntitySettings
             End If
         End Sub
         Sub Save(ByVal FullFileName As String)

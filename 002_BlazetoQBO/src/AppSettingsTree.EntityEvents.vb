@@ -484,11 +484,7 @@ Partial Public Class AppSettingsTree
 
     End Sub
 
-    ''' <summary>
-    ''' Handles binds this method to cmbTotalSalesOffestItem. The method name does not decide which
-    ''' control it serves.
-    ''' </summary>
-    Private Sub cmbSalesTaxOffestItem_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbTotalSalesOffestItem.SelectedIndexChanged
+    Private Sub cmbTotalSalesOffestItem_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbTotalSalesOffestItem.SelectedIndexChanged
 
         If Me.initializing Then Exit Sub
         currentEntity.QBTotalSalesOffsetItemID = Me.cmbTotalSalesOffestItem.SelectedValue

@@ -232,12 +232,12 @@ Partial Public Class AppSettingsTree
                         myAuthTick.authTicket = myQBFiles.Single.AuthTicket
                     End If
 
-                    Dim qbOnlineHelperQBWC = New QBOnlineHelper.QBOnlineHelper(qboConnection.ClientID, qboConnection.ClientSecret, qboConnection.RedirectURL, qboEnvironment, qboConnection.QueryBaseURL, "", "")
+                    Dim qboHelper = New QBOnlineHelper.QBOnlineHelper(qboConnection.ClientID, qboConnection.ClientSecret, qboConnection.RedirectURL, qboEnvironment, qboConnection.QueryBaseURL, "", "")
 
                     Try
                         ' The returned ticket replaces the local one, so the tokens saved below
                         ' are the ones just returned.
-                        myAuthTick = Await qbOnlineHelperQBWC.getAuthTicketInfo(myAuthTick)
+                        myAuthTick = Await qboHelper.getAuthTicketInfo(myAuthTick)
                         Thread.Sleep(2000)
 
                         QBORealmID = myAuthTick.realmId
@@ -317,9 +317,9 @@ Partial Public Class AppSettingsTree
             Dim myAuthTick = New AuthTicketInfo
 
             Try
-                Dim qbOnlineHelperQBWC = New QBOnlineHelper.QBOnlineHelper(qboConnection.ClientID, qboConnection.ClientSecret, qboConnection.RedirectURL, qboEnvironment, qboConnection.QueryBaseURL, "", "")
+                Dim qboHelper = New QBOnlineHelper.QBOnlineHelper(qboConnection.ClientID, qboConnection.ClientSecret, qboConnection.RedirectURL, qboEnvironment, qboConnection.QueryBaseURL, "", "")
 
-                myAuthTick = Await qbOnlineHelperQBWC.getAuthTicketInfoFromLogin(qboEnvironment)
+                myAuthTick = Await qboHelper.getAuthTicketInfoFromLogin(qboEnvironment)
 
                 Thread.Sleep(1000)
 
@@ -327,7 +327,7 @@ Partial Public Class AppSettingsTree
                 If Not String.IsNullOrEmpty(myAuthTick.realmId) Then
 
                     Dim myQuery = "SELECT * FROM CompanyInfo  "
-                    Dim companyInfoList = qbOnlineHelperQBWC.GetList(Of CompanyInfo)(myQuery, myAuthTick, "CompanyInfo")
+                    Dim companyInfoList = qboHelper.GetList(Of CompanyInfo)(myQuery, myAuthTick, "CompanyInfo")
 
                     If Not IsNothing(qbFileInfoList) Then
                         btnSaveQBFiles.Enabled = True

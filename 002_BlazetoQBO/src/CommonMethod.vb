@@ -213,19 +213,19 @@ Public Module CommonMethod
     ''' InvalidCastException.
     ''' </summary>
     Public Function SetupComboboxCell(ByVal CellObj As Object, ByVal KVPList As List(Of KeyValuePair(Of String, String)), ByVal DefaultID As String) As DataGridViewComboBoxCell
-        Dim ComboxBoxCell As DataGridViewComboBoxCell = DirectCast(CellObj, DataGridViewComboBoxCell)
+        Dim comboBoxCell As DataGridViewComboBoxCell = DirectCast(CellObj, DataGridViewComboBoxCell)
 
-        ComboxBoxCell.DataSource = KVPList
+        comboBoxCell.DataSource = KVPList
         ' These strings name the KeyValuePair properties, so they must stay "Key" and "Value".
-        ComboxBoxCell.ValueMember = "Key"
-        ComboxBoxCell.DisplayMember = "Value"
+        comboBoxCell.ValueMember = "Key"
+        comboBoxCell.DisplayMember = "Value"
         ' DefaultID is a key, not display text. An empty or Nothing DefaultID leaves the cell's
         ' current value in place.
         If Not String.IsNullOrEmpty(DefaultID) Then
-            ComboxBoxCell.Value = DefaultID
+            comboBoxCell.Value = DefaultID
         End If
 
-        Return ComboxBoxCell
+        Return comboBoxCell
 
     End Function
 

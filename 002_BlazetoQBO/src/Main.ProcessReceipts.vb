@@ -113,7 +113,7 @@ Partial Public Class Main
         Dim totalCityTax As Decimal = New Decimal()
         Dim totalStateTax As Decimal = New Decimal()
         Dim totalFedTax As Decimal = New Decimal()
-        Dim totalCountyissTax As Decimal = New Decimal()
+        Dim totalCountyTax As Decimal = New Decimal()
         Dim Total_AL_Excise As Decimal = New Decimal()
         Dim totalNALPreExciseTax As Decimal = New Decimal()
         Dim Total_Tax As Decimal
@@ -330,7 +330,7 @@ Partial Public Class Main
                         totalCityTax = New Decimal()
                         totalStateTax = New Decimal()
                         totalFedTax = New Decimal()
-                        totalCountyissTax = New Decimal()
+                        totalCountyTax = New Decimal()
                         Total_AL_Excise = New Decimal()
                         totalNALPreExciseTax = New Decimal()
                         returnTotal = New Decimal()
@@ -630,7 +630,7 @@ Partial Public Class Main
                                                     totalCityTax = New Decimal
                                                     totalStateTax = New Decimal
                                                     totalFedTax = New Decimal
-                                                    totalCountyissTax = New Decimal
+                                                    totalCountyTax = New Decimal
                                                     Total_AL_Excise = New Decimal
                                                     totalNALPreExciseTax = New Decimal
                                                     For Each blazeItem As BlazeAPI.APITransactions.Item In trans.cart.items
@@ -816,7 +816,7 @@ Partial Public Class Main
                                                             totalCityTax = totalCityTax + blazeItem.taxResult.totalCityPreTax
                                                             totalStateTax = totalStateTax + blazeItem.taxResult.totalStatePreTax
                                                             totalFedTax = totalFedTax + blazeItem.taxResult.totalFedPreTax
-                                                            totalCountyissTax = totalCountyissTax + blazeItem.taxResult.totalCountyPreTax
+                                                            totalCountyTax = totalCountyTax + blazeItem.taxResult.totalCountyPreTax
                                                             Total_AL_Excise = Total_AL_Excise + (blazeItem.taxResult.totalALExciseTax - blazeItem.taxResult.totalALPostExciseTax)
                                                             totalNALPreExciseTax = totalNALPreExciseTax + blazeItem.taxResult.totalNALPreExciseTax
                                                         Else
@@ -1333,7 +1333,7 @@ Partial Public Class Main
 
                                                     Dim CountyPricePreTax As Decimal = New Decimal
                                                     If entity.SeparateTax = True Then
-                                                        CountyPricePreTax = totalCountyissTax
+                                                        CountyPricePreTax = totalCountyTax
                                                     Else
                                                         CountyPricePreTax = 0.0
                                                     End If
@@ -2468,11 +2468,11 @@ Partial Public Class Main
                                                                 ' accounts A and B with 30 and 20 give A 50 From and
                                                                 ' B 50 To; with 30 and -20 they give A 10 From and B
                                                                 ' 10 To.
-                                                                Dim qbInvListNamea = qbJournalListName.Where(Function(j) j.ItemTypeID = adjustmentFrom)
+                                                                Dim fromJournalLines = qbJournalListName.Where(Function(j) j.ItemTypeID = adjustmentFrom)
 
                                                                 If localInventoryAsset <> 0 Then
-                                                                    If qbInvListNamea.Count = 1 Then
-                                                                        qbInvListNamea.Single.Amount += If(qbInvListNamea.Single.ItemDescription = "From", 1, -1) * Convert.ToDouble(localInventoryAsset)
+                                                                    If fromJournalLines.Count = 1 Then
+                                                                        fromJournalLines.Single.Amount += If(fromJournalLines.Single.ItemDescription = "From", 1, -1) * Convert.ToDouble(localInventoryAsset)
                                                                     Else
                                                                         Dim firstJournalAmount As New AppClassHelper.InvoiceItemTypeSummary
                                                                         firstJournalAmount.Amount = Convert.ToDouble(localInventoryAsset)
@@ -2482,11 +2482,11 @@ Partial Public Class Main
                                                                     End If
                                                                 End If
 
-                                                                Dim qbInvListNameb = qbJournalListName.Where(Function(j) j.ItemTypeID = adjustmentTo)
+                                                                Dim toJournalLines = qbJournalListName.Where(Function(j) j.ItemTypeID = adjustmentTo)
 
                                                                 If localInventoryAsset <> 0 Then
-                                                                    If qbInvListNameb.Count = 1 Then
-                                                                        qbInvListNameb.Single.Amount += If(qbInvListNameb.Single.ItemDescription = "To", 1, -1) * Convert.ToDouble(localInventoryAsset)
+                                                                    If toJournalLines.Count = 1 Then
+                                                                        toJournalLines.Single.Amount += If(toJournalLines.Single.ItemDescription = "To", 1, -1) * Convert.ToDouble(localInventoryAsset)
                                                                     Else
                                                                         Dim secondJournalAmount As New AppClassHelper.InvoiceItemTypeSummary
                                                                         secondJournalAmount.Amount = Convert.ToDouble(localInventoryAsset)

@@ -443,10 +443,10 @@ Partial Public Class Main
 
 
     Private Sub menuFileSettingsTree_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menuFileSettingsTree.Click
-        CallAppettingsTreeForm(SelectedLocation)
+        CallAppSettingsTreeForm(SelectedLocation)
     End Sub
 
-    Private Sub CallAppettingsTreeForm(compName As String)
+    Private Sub CallAppSettingsTreeForm(compName As String)
         Dim at As New AppSettingsTree
         at.LoadSettings(compName, True)
 
