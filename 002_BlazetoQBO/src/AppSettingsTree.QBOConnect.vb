@@ -308,7 +308,7 @@ Partial Public Class AppSettingsTree
 
         ' The application connection is created on the first click and reused after that.
         If qboConnection Is Nothing Then
-            qboConnection = CheckinModule.QBOApplicationConnection(CInt("76"), isTestWebAPI, isQBOSandbox, "https://vendor-site.example")
+            qboConnection = CheckinModule.QBOApplicationConnection(CInt(PRODID), isTestWebAPI, isQBOSandbox, "https://vendor-site.example")
         End If
 
         ' Without a client ID no login is attempted and the click does nothing.

@@ -65,7 +65,7 @@ Partial Public Class Main
                 ' check-in is retried on the next connect.
                 If Not checkedIn AndAlso entity.ShopKey IsNot Nothing Then
                     Dim achInfo As String = entity.EntityName & " - " & entity.ShopKey
-                    If APIHelper.CheckinModule.GeneralProductActivity(achInfo, "76", isTestWebAPI, My.Settings.ZALROVIOUserName, "https://www.vendor.example") Then
+                    If APIHelper.CheckinModule.GeneralProductActivity(achInfo, PRODID, isTestWebAPI, My.Settings.ZALROVIOUserName, "https://www.vendor.example") Then
                         checkedIn = True
                     End If
                 End If

@@ -151,7 +151,7 @@ Partial Public Class Main
                     If checkedIn = False AndAlso entity.EntityName IsNot Nothing Then
                         Dim ProductIdentifier As String
                         ProductIdentifier = entity.EntityName + " - " + entity.ShopKey
-                        APIHelper.CheckinModule.GeneralProductActivity(ProductIdentifier, CInt("76"), isTestWebAPI,
+                        APIHelper.CheckinModule.GeneralProductActivity(ProductIdentifier, CInt(PRODID), isTestWebAPI,
                                                                        My.Settings.ZALROVIOUserName, "https://checkin.example")
                     End If
 
@@ -442,7 +442,7 @@ Partial Public Class Main
                                 While continueLoop
                                     ' Transactions are paged by offset with a page size of 100.
                                     ' itemcount is the offset of the next page.
-                                    transactionResult = BlazeAPI.APITransactions.GetTransactions("YOUR_BLAZE_PARTNER_KEY", entity.ShopKey, receiptProcessDate.ToShortDateString, itemcount.ToString, "100")
+                                    transactionResult = BlazeAPI.APITransactions.GetTransactions("YOUR_BLAZE_PARTNER_KEY", entity.ShopKey, receiptProcessDate.ToShortDateString, itemcount.ToString, skipLimit.ToString)
 
                                     If transactionResult IsNot Nothing Then
                                         If transactionResult.values.Count > 0 Then
@@ -451,7 +451,7 @@ Partial Public Class Main
                                                 ' total. For example, a total of 250 gives
                                                 ' Ceiling(2.5) = 3 steps, and each later page adds
                                                 ' one step.
-                                                SetupProgressBar(pbTrxBatch, 0, CInt(Math.Ceiling(transactionResult.total / 100)))
+                                                SetupProgressBar(pbTrxBatch, 0, CInt(Math.Ceiling(transactionResult.total / skipLimit)))
                                             End If
                                             IncrementProgressBar(pbTrxBatch)
                                             SetupProgressBar(pbTrxID, 1, transactionResult.values.Count)
@@ -1526,8 +1526,8 @@ Partial Public Class Main
                                     ' example, 250 transactions are read at offsets 0, 100 and
                                     ' 200, and the 50-row third page ends the loop. An empty page
                                     ' also ends it.
-                                    If transactionResult IsNot Nothing AndAlso transactionResult.values.Count = 100 Then
-                                        itemcount += 100
+                                    If transactionResult IsNot Nothing AndAlso transactionResult.values.Count = skipLimit Then
+                                        itemcount += skipLimit
                                     Else
                                         continueLoop = False
                                     End If

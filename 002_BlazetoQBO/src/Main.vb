@@ -210,7 +210,7 @@ Partial Public Class Main
             ' trial suffix.
             ResetForm()
 
-            Dim au As New ApplicationUpdater.ApplicationUpdater("76", isTestWebAPI, "https://licensing.example")
+            Dim au As New ApplicationUpdater.ApplicationUpdater(PRODID, isTestWebAPI, "https://licensing.example")
             au.InstallUpdate(installing, appFolder, My.Settings.CommonDataFolder, logFile, isTestMode, isTestWebAPI)
             'Delete old log files, keeping the configured retention
             If Not String.IsNullOrEmpty(My.Settings.CommonDataFolder) Then
@@ -228,7 +228,7 @@ Partial Public Class Main
             'returns  a webapplication model (.Security Token) for QBO API Calls
             'qboEnvironment can be SANDBOX or PRODUCTION
             If qboConnection Is Nothing Then
-                qboConnection = APIHelper.CheckinModule.QBOApplicationConnection("76", isTestWebAPI, isQBOSandbox, "https://licensing.example")
+                qboConnection = APIHelper.CheckinModule.QBOApplicationConnection(PRODID, isTestWebAPI, isQBOSandbox, "https://licensing.example")
             End If
 
             checkedIn = False

@@ -82,13 +82,11 @@ Public Class PaymentItemMap
                 ' offset, and a shorter page ends the day. For example, 250 transactions are read
                 ' at offsets 0, 100 and 200. Exactly 200 needs a third call that returns 0 rows.
                 Do While exitLoop
-                    ' The page size passed here must stay equal to the 100 tested below, or paging
-                    ' stops early or never advances.
                     curTransactions = APITransactions.GetTransactions("YOUR_BLAZE_API_KEY",
                                                                       shopKey,
                                                                       fromDate.ToShortDateString,
                                                                       curOffset.ToString,
-                                                                      "100")
+                                                                      skipLimit.ToString)
                     If curTransactions IsNot Nothing Then
                         If curTransactions.values.Count > 0 Then
                             For Each curTrans In curTransactions.values
@@ -101,8 +99,8 @@ Public Class PaymentItemMap
                             Next
                         End If
                     End If
-                    If curTransactions IsNot Nothing AndAlso curTransactions.values.Count = 100 Then
-                        curOffset += 100
+                    If curTransactions IsNot Nothing AndAlso curTransactions.values.Count = skipLimit Then
+                        curOffset += skipLimit
                     Else
                         exitLoop = False
                     End If
