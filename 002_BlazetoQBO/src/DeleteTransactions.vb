@@ -176,11 +176,9 @@ Public Class DeleteTransactions
             dtEndDelete.Enabled = True
             gbTransactions.Enabled = True
 
-            Dim cTasks As New List(Of Threading.Tasks.Task)
-            cTasks.Add(ConnectQBO(DirectCast(cmbSelectLocation.SelectedItem, BlazeEntity)))
             ' Awaited before reading preferences because the preferences call uses the ticket and
             ' helper that ConnectQBO replaces on Main.
-            Await Threading.Tasks.Task.WhenAll(cTasks)
+            Await ConnectQBO(DirectCast(cmbSelectLocation.SelectedItem, BlazeEntity))
 
             companyPreferences = Main._qBOnlineHelper.GetQBOCompanyPreferences(Main._authTicketInfo)
 

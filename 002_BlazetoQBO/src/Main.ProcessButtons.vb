@@ -16,13 +16,9 @@ Partial Public Class Main
         ' Read before the Await so the location processed is the one chosen at the click, even if
         ' the selection changes while connecting.
         Dim entity As AppClassHelper.BlazeEntity = CType(cmbSelectLocation.SelectedItem, AppClassHelper.BlazeEntity)
-        Dim tasks As New List(Of Task)
-
-        tasks.Add(ConnectQBO(CType(cmbSelectLocation.SelectedItem, AppClassHelper.BlazeEntity)))
-
         ' Processing starts only after the connection task completes; if ConnectQBO faults, the
         ' Await rethrows and neither ProcessReceipts nor CloseQBO runs.
-        Await Task.WhenAll(tasks)
+        Await ConnectQBO(entity)
         ProcessReceipts(entity)
         CloseQBO()
 
@@ -45,12 +41,8 @@ Partial Public Class Main
 
         ' Read before the Await so the bills go to the location chosen at the click.
         Dim entity As AppClassHelper.BlazeEntity = CType(cmbSelectLocation.SelectedItem, AppClassHelper.BlazeEntity)
-        Dim tasks As New List(Of Task)
-
-        tasks.Add(ConnectQBO(CType(cmbSelectLocation.SelectedItem, AppClassHelper.BlazeEntity)))
-
         ' If the connection fails, the Await rethrows and ProcessBills and CloseQBO are skipped.
-        Await Task.WhenAll(tasks)
+        Await ConnectQBO(entity)
         ProcessBills(entity)
         CloseQBO()
 

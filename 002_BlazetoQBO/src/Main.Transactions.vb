@@ -503,7 +503,6 @@ Partial Public Class Main
         Dim logFileDialog As New OpenFileDialog
         Try
             logFileDialog.AddExtension = True
-            logFileDialog.AddExtension = True
             logFileDialog.InitialDirectory = logFolder
             logFileDialog.Filter = "Logs and Summaries|*.log; *.xlsx"
 
@@ -529,7 +528,6 @@ Partial Public Class Main
         If maxValue < minValue Then maxValue = minValue
         progressBar.Maximum = maxValue
         progressBar.Value = minValue
-        Dim percentComplete As Integer = 0
         progressBar.Visible = True
     End Sub
 

@@ -317,8 +317,7 @@ Partial Public Class Main
             If appSettings.BlazeEntitySettings.Count > 0 Then
                 Dim blazeEntities As New List(Of AppClassHelper.BlazeEntity)
                 For Each BE As AppClassHelper.BlazeEntity In appSettings.BlazeEntitySettings
-                    Dim blrec As New AppClassHelper.BlazeEntity
-                    blrec = BE
+                    Dim blrec As AppClassHelper.BlazeEntity = BE
                     ' For an entity that does not break out adult and medical, each product
                     ' mapping's inventory asset account is moved into a new asset mapping list and
                     ' cleared on the product mapping. This only runs while the asset list is
