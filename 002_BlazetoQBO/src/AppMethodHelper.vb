@@ -218,7 +218,7 @@ Module AppMethodHelper
                     If Not excludeList.Contains(fldName) Then
                         ' A generic KeyValuePair type name looks like "KeyValuePair`2", so a
                         ' containment test is used, and Key and Value are compared separately.
-                        If fld.PropertyType.Name.ToString.Contains("KeyValuePair") Then
+                        If fld.PropertyType.Name.Contains("KeyValuePair") Then
                             If fld.GetValue(source1).Key <> fld.GetValue(source2).Key _
                             Or fld.GetValue(source1).Value <> fld.GetValue(source2).Value Then 'found a difference
                                 CompareObjects = False

@@ -666,7 +666,6 @@ Public Class PaymentItemMap
                     currentItem.QBRefundItemListID = Convert.ToString(Row.Cells(qbRefundItemIdx).Value)
 
                     If Row.Cells(CutoffTimeidx).Value Is Nothing Then
-                        Dim test As String = ""
                     Else
                         currentItem.CutoffTime = Row.Cells(CutoffTimeidx).Value.ToString.Trim
                     End If

@@ -197,13 +197,13 @@ Public Class ProductItemMap
 
             For Each xRow As DataGridViewRow In dgvProductMap.Rows
                 If Not xRow.IsNewRow Then
-                    Dim Blaze As New ProductXref
+                    Dim xref As New ProductXref
 
-                    Blaze.BlazeValue = xRow.Cells(BlazeProductIdx).Value.ToString.Trim
-                    Blaze.QBItemListID = xRow.Cells(qbItemIdx).Value.ToString
-                    Blaze.QBCostOfGoodsSoldListID = xRow.Cells(qbCostOfGoodsSoldIdx).Value.ToString
+                    xref.BlazeValue = xRow.Cells(BlazeProductIdx).Value.ToString.Trim
+                    xref.QBItemListID = xRow.Cells(qbItemIdx).Value.ToString
+                    xref.QBCostOfGoodsSoldListID = xRow.Cells(qbCostOfGoodsSoldIdx).Value.ToString
 
-                    BlazeProductXRefList.Add(Blaze)
+                    BlazeProductXRefList.Add(xref)
                 End If
             Next
             ' Sorting needs at least two entries.
@@ -517,15 +517,15 @@ Public Class ProductItemMap
 
             For Each xRow As DataGridViewRow In dgvProductMap.Rows
                 If Not xRow.IsNewRow Then
-                    Dim Blaze As New ProductXref
+                    Dim xref As New ProductXref
 
                     ' Both combo cells must be non-Nothing here. Rows added by code and the new
                     ' row entered through RowEnter get "" for this reason.
-                    Blaze.BlazeValue = Convert.ToString(xRow.Cells(BlazeProductIdx).Value).Trim
-                    Blaze.QBItemListID = Convert.ToString(xRow.Cells(qbItemIdx).Value)
-                    Blaze.QBCostOfGoodsSoldListID = Convert.ToString(xRow.Cells(qbCostOfGoodsSoldIdx).Value)
+                    xref.BlazeValue = Convert.ToString(xRow.Cells(BlazeProductIdx).Value).Trim
+                    xref.QBItemListID = Convert.ToString(xRow.Cells(qbItemIdx).Value)
+                    xref.QBCostOfGoodsSoldListID = Convert.ToString(xRow.Cells(qbCostOfGoodsSoldIdx).Value)
 
-                    BlazeProductXRefList.Add(Blaze)
+                    BlazeProductXRefList.Add(xref)
                 End If
             Next
             If BlazeProductXRefList.Count > 1 Then
