@@ -365,7 +365,6 @@ Public Class InvAssetAcctMap
 
         ValidateGrid = True
 
-        Dim valid As Boolean = True
 
         For rowIdx As Integer = 0 To dgvInvAssetMap.Rows.Count - 1
 

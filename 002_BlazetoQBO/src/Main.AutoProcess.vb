@@ -2,7 +2,6 @@ Partial Public Class Main
     Inherits System.Windows.Forms.Form
 
     Private Async Function AutoProcess() As Task
-        Dim LogDate As String = ""
         If AppMethodHelper.appSettings.BlazeEntitySettings.Count > 0 Then
             ' The Try is inside the loop, so an exception in one entity is logged and the entities
             ' after it are still processed.

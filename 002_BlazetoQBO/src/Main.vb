@@ -105,7 +105,6 @@ Partial Public Class Main
                 My.Settings.Save()
             End If
 
-            Dim cntr As Integer = 0
             ' Arguments are matched case-insensitively, and unknown ones are ignored. XYZZY is
             ' accepted but sets nothing.
             For Each Str As String In My.Application.CommandLineArgs
