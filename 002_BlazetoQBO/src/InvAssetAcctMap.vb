@@ -365,7 +365,6 @@ Public Class InvAssetAcctMap
 
         ValidateGrid = True
 
-
         For rowIdx As Integer = 0 To dgvInvAssetMap.Rows.Count - 1
 
             Dim prodRow As DataGridViewRow = dgvInvAssetMap.Rows(rowIdx)
