@@ -294,6 +294,7 @@ Partial Public Class Main
                     'get the appsettings from the application folder
 
                     If Not String.IsNullOrEmpty(My.Settings.CommonDataFolder) Then
+                        EstablishFoldersAndFiles()
                         appSettings = New AppClassHelper.AppSettings(appFolder)
                     End If
                 Else

@@ -37,6 +37,7 @@ Public Class StartTests
     Public Sub FirstRunSetupAsksForTheSharedFolder()
         Dim folder = NewDataFolder()
         Settings.CommonDataFolder = ""
+        AppMethodHelper.EstablishFoldersAndFiles()
         Dim pages As New List(Of String)
         Using boxes As New Dialogs(DialogResult.Yes)
             boxes.OnForm = Sub(f)
@@ -54,5 +55,6 @@ Public Class StartTests
         Assert.Equal({"General", "General,QB Files,Entity"}, pages)
         Assert.Equal(folder, Settings.CommonDataFolder)
         Assert.True(IO.File.Exists(AppMethodHelper.strXMLAppSettingsFullFileName))
+        Assert.StartsWith(folder & "\Logs\", AppMethodHelper.logFile)
     End Sub
 End Class
